@@ -1,4 +1,4 @@
-Partial Class frmShift
+Partial Public Class frmShift
 
     'Instance variables to the form's properties
     Public WithEvents fShowData As frmShowData

@@ -27,6 +27,12 @@ Partial Public Class mdleDataAccess
         TextFile = 2
     End Enum
 
+    Public Enum DBTypeEnum As Integer
+        ACCESS = 0
+        EXCEL = 1
+        NS_MATRIX = 2
+    End Enum
+
     Public Enum NS_COLSTATS As Integer
         Mean = 0
         Sum = 1

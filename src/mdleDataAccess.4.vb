@@ -3,14 +3,11 @@ Imports System.IO
 Imports System.Data.common
 Imports System.Data
 Imports System.Data.OleDb
-Imports ObbeMex.mdleMath
-Imports ObbeMex.mdleMiscFunctions
 
-Partial Public Module mdleDataAccess
+Partial Public Class mdleDataAccess
 
-Declare Function translateSymbols Lib "NSSYMBOL.DLL" (ByVal filename As String, ByVal numExemplars As Long) As Integer
 
-Public Function addMovingAverageColumn(ByVal columnIndex As Int32, ByVal windowSize As Int32, Optional ByVal datasetName As String = "") As Integer
+Public Shared Function addMovingAverageColumn(ByVal columnIndex As Int32, ByVal windowSize As Int32, Optional ByVal datasetName As String = "") As Integer
     If datasetName = "" Then datasetName = chosenDatasourceName
     Dim NSDataset As DataTable = masterDataset.Tables(datasetName)
     Dim colData As Object() = getColumnData(columnIndex, datasetName, _
@@ -91,7 +88,7 @@ Cleanup:
 End Function
  
 
-Public Function addRandomizeRowsTable(Optional ByVal datasetName As String = "", _
+Public Shared Function addRandomizeRowsTable(Optional ByVal datasetName As String = "", _
  Optional ByVal newDatasetName As String = "", Optional ByVal setChosenDatasourceName As Boolean = True) As Integer
 
     If datasetName = "" Then datasetName = chosenDatasourceName
@@ -183,7 +180,7 @@ Cleanup:
     End If
 End Function
 
-Public Function addSampleTable(ByVal sampleEvery As Int32, Optional ByVal datasetName As String = "", _
+Public Shared Function addSampleTable(ByVal sampleEvery As Int32, Optional ByVal datasetName As String = "", _
  Optional ByVal newDatasetName As String = "", _
  Optional ByVal setChosenDatasourceName As Boolean = False) As Integer
     If datasetName = "" Then datasetName = chosenDatasourceName
@@ -276,7 +273,7 @@ End Function
 ''' per header in that file, and the original column and its definition row are removed. Returns -1
 ''' on any failure.
 ''' </summary>
-Public Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optional ByVal tableName As String = "") As Integer
+Public Shared Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optional ByVal tableName As String = "") As Integer
 
     Dim tempFileN As String = System.IO.Path.GetTempFileName()
 
@@ -458,7 +455,7 @@ Cleanup:
 
 End Function
 
-Public Function createDataset(ByVal newDatasetName As String, ByVal sourceDataSetName As String, _
+Public Shared Function createDataset(ByVal newDatasetName As String, ByVal sourceDataSetName As String, _
         ByVal selectionType As NS_PARTITIONDB_TYPES, ByVal selectionParams As Object, _
         Optional ByVal nsdbTableName As String = "", Optional ByVal acceptChangesDuringFill As Boolean = False) As Integer
     ' Contiguous-block and random selections are handed to their own functions. Any other
@@ -475,7 +472,7 @@ Public Function createDataset(ByVal newDatasetName As String, ByVal sourceDataSe
     End Select
 End Function
 
-Public Function fillBlanksInDataTable(ByVal findWhat As Object, ByVal colIndex As Int32, ByVal fillType As NS_FILLBLANKS, _
+Public Shared Function fillBlanksInDataTable(ByVal findWhat As Object, ByVal colIndex As Int32, ByVal fillType As NS_FILLBLANKS, _
         Optional ByVal fillValue As Object = Nothing, Optional ByVal TableName As String = "") As Integer
 
     If TableName = "" Then
@@ -581,4 +578,4 @@ Cleanup:
         Return -1
     End If
 End Function
-End Module
+End Class

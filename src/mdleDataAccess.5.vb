@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Partial Module mdleDataAccess
+Partial Public Class mdleDataAccess
 
     'Global Events declared here
 
@@ -10,7 +10,7 @@ Partial Module mdleDataAccess
 #Region "Private Functions"
 
     'The following function creates a dataset based on a random partitioning algorithm specified by the selectionType parameter
-    Private Function createDatasetByRandomSelection(ByVal newDatasetName As String, ByVal sourceDataSetName As String, ByVal selectionType As NS_PARTITIONDB_TYPES, ByVal selectionParams As Object, Optional ByVal nsdbTableName As String = "", Optional ByVal acceptChangesDuringFill As Boolean = False) As Integer
+    Private Shared Function createDatasetByRandomSelection(ByVal newDatasetName As String, ByVal sourceDataSetName As String, ByVal selectionType As NS_PARTITIONDB_TYPES, ByVal selectionParams As Object, Optional ByVal nsdbTableName As String = "", Optional ByVal acceptChangesDuringFill As Boolean = False) As Integer
 
         Dim parameterArray() As String
         Dim colValues() As Object
@@ -183,7 +183,7 @@ ProcessingAborted:
     End Function
 
     'The following function creates a dataset from a contiguous block of rows specified by the selectionParams parameter
-    Private Function createDatasetByContiguousBlock(ByVal newDatasetName As String, ByVal sourceDataSetName As String, ByVal selectionParams As Object, Optional ByVal nsdbTableName As String = "", Optional ByVal acceptChangesDuringFill As Boolean = False) As Integer
+    Private Shared Function createDatasetByContiguousBlock(ByVal newDatasetName As String, ByVal sourceDataSetName As String, ByVal selectionParams As Object, Optional ByVal nsdbTableName As String = "", Optional ByVal acceptChangesDuringFill As Boolean = False) As Integer
 
         Dim parameterArray() As String
         Dim colValues() As Object
@@ -330,7 +330,7 @@ ProcessingAborted:
 
 #Region "Public Functions"
 
-    Public Function deleteDataset(ByVal datasetName As String) As Integer
+    Public Shared Function deleteDataset(ByVal datasetName As String) As Integer
 
 
         If checkForProjectDefTables() <> 0 Then
@@ -385,7 +385,7 @@ ProcessingAborted:
 
 
     'Delete a column and update the relevant entries in NSDatasetsInfo and NSDatasetsColDef tables
-    Public Function deleteColumn(ByVal columnName As String, Optional ByVal datasetName As String = "") As Integer
+    Public Shared Function deleteColumn(ByVal columnName As String, Optional ByVal datasetName As String = "") As Integer
 
         If checkForProjectDefTables() <> 0 Then
             Return -1
@@ -446,7 +446,7 @@ ProcessingAborted:
     End Function
 
     'Rename a column in a table and update the project definition tables
-    Public Function renameColumn(ByVal originalName As String, ByVal newName As String, Optional ByVal datasetName As String = "") As Integer
+    Public Shared Function renameColumn(ByVal originalName As String, ByVal newName As String, Optional ByVal datasetName As String = "") As Integer
 
         If checkForProjectDefTables() <> 0 Then
             Return -1
@@ -518,7 +518,7 @@ ProcessingAborted:
 
     End Function
 
-    Public Function createProjectInfoTable() As Integer
+    Public Shared Function createProjectInfoTable() As Integer
 
         Dim masterInfoTable As DataTable
 
@@ -563,7 +563,7 @@ ProcessingAborted:
     'If colTypes <> Nothing then the type of each colums will be defined in colTypes. If the AddNewColumnsOnly option is selected then
     ' newColumnNames of size colTypes needs to be defined. In all other cases where 
     'colTypes <> Nothing, size of colTypes has to be equal to the number of columns in the dataset
-    Public Function addRecordsToColDefTable(ByRef dt As DataTable, Optional ByRef colTypes As String() = Nothing, Optional ByVal addNewColumnsOnly As Boolean = False, Optional ByVal newColumnNames As String() = Nothing) As Integer
+    Public Shared Function addRecordsToColDefTable(ByRef dt As DataTable, Optional ByRef colTypes As String() = Nothing, Optional ByVal addNewColumnsOnly As Boolean = False, Optional ByVal newColumnNames As String() = Nothing) As Integer
 
         Dim columnInfoTable As DataTable
         Dim errString As String
@@ -688,7 +688,7 @@ ProcessingAborted:
     'createDataset Column Info Table creates a information table for every dataset in the project. It also allows the user
     'to change the column name and/or assign a type to the column. 
 
-    Public Function createDatasetColumnInfoTable(Optional ByVal datasetname As String = "") As Integer
+    Public Shared Function createDatasetColumnInfoTable(Optional ByVal datasetname As String = "") As Integer
 
         ' This returns -1 if the table already exists. Callers only create it when the table is
         ' missing.
@@ -711,7 +711,7 @@ ProcessingAborted:
 
     End Function
 
-    Private Function updateDatasetInfo(ByVal datasetname As String, ByVal colNames() As Object, ByVal colvalues() As Object) As Integer
+    Private Shared Function updateDatasetInfo(ByVal datasetname As String, ByVal colNames() As Object, ByVal colvalues() As Object) As Integer
 
         Dim colInfoTable As DataTable
         Dim colName() As Object
@@ -747,7 +747,7 @@ ProcessingAborted:
     'If a dataset is being updated (e.g. if the user has changed the row numbers of a dataset) then the user needs
     'to call updateProjectInfoTable with addNewRecord = False. In the case of an update ParameterArray is compulsory
 
-    Public Function updateProjectInfoTable(ByVal infoarray() As Object, Optional ByVal parameterArray() As String = Nothing, Optional ByVal addNewRecord As Boolean = True) As Integer
+    Public Shared Function updateProjectInfoTable(ByVal infoarray() As Object, Optional ByVal parameterArray() As String = Nothing, Optional ByVal addNewRecord As Boolean = True) As Integer
 
         Dim foundrows() As DataRow
         Dim DSInfoTable As DataTable
@@ -831,7 +831,7 @@ ProcessingAborted:
 
     End Function
 
-    Public Function updateColDefTable(ByRef dt As DataTable, ByVal infoArray() As Object, ByVal parameterArray() As Object) As Integer
+    Public Shared Function updateColDefTable(ByRef dt As DataTable, ByVal infoArray() As Object, ByVal parameterArray() As Object) As Integer
 
         Dim datasetCols() As DataRow 'a collection of rows corresponding to the DatasetName and the colname in ColInfoTable
         Dim DSColTable As DataTable
@@ -875,4 +875,4 @@ ProcessingAborted:
 
 #End Region
 
-End Module 'End of The Module File
+End Class 'End of The Module File

@@ -1,7 +1,7 @@
 Option Strict Off
 Option Explicit On
 
-Partial Public Module mdleDataAccess
+Partial Public Class mdleDataAccess
 
 #Region "Initialization Routine for this DataModule - called from Initialization Module"
 #Region "Variable Declarations"
@@ -17,7 +17,7 @@ Partial Public Module mdleDataAccess
     ''' missing table, an index past the last column, unreadable data, or a bad cell. Otherwise the
     ''' return value is left at 0.
     ''' </summary>
-    Public Function getCorrelation(ByVal column1Index As Integer, ByVal column2Index As Integer, ByRef r As Single, Optional ByVal datasetName As String = "") As Integer
+    Public Shared Function getCorrelation(ByVal column1Index As Integer, ByVal column2Index As Integer, ByRef r As Single, Optional ByVal datasetName As String = "") As Integer
         Dim i As Integer
         Dim totalElements As Integer
         Dim s1 As Single
@@ -123,7 +123,7 @@ Partial Public Module mdleDataAccess
     ''' Statistics for one column of the chosen datasource, never a named dataset. Variance is the
     ''' population form, dividing by the row count. An unlisted type returns 0.
     ''' </summary>
-    Public Function getColumnStats(ByVal columnIndex As Integer, _
+    Public Shared Function getColumnStats(ByVal columnIndex As Integer, _
                                     ByVal type As NS_COLSTATS) As Object
         Dim mean As Double
         Dim sum As Double
@@ -207,7 +207,7 @@ Partial Public Module mdleDataAccess
         getColumnStats = retVal
     End Function
 
-    Private Function handComputeAverageOfColumns(ByVal columnData() As Single) As Object
+    Private Shared Function handComputeAverageOfColumns(ByVal columnData() As Single) As Object
         Dim nr As Integer
         Dim i As Integer
         Dim sum As Double
@@ -226,7 +226,7 @@ Partial Public Module mdleDataAccess
     ''' trailing digit and recurses until a free name is found: "Temp" gives "Temp1", and "Temp1"
     ''' gives "Temp2". On a missing table the result is the string "-1".
     ''' </summary>
-    Public Function checkColumnnamesForRepetition(ByVal colName As String, Optional ByVal tableName As String = "") As String
+    Public Shared Function checkColumnnamesForRepetition(ByVal colName As String, Optional ByVal tableName As String = "") As String
         Dim totalNumCols As Integer
         Dim aCol As String
         Dim tempStr As String
@@ -274,7 +274,7 @@ Partial Public Module mdleDataAccess
     ''' averages indexes 4, 3 and 2. Returns -1 if the window would start before index 0. Cells that
     ''' cannot be added are skipped but still count in the divisor.
     ''' </summary>
-    Private Function getAverageOfWindow(ByRef colData() As Object, ByVal currIndex As Integer, ByVal windowSize As Integer, ByRef retVal As Double) As Integer
+    Private Shared Function getAverageOfWindow(ByRef colData() As Object, ByVal currIndex As Integer, ByVal windowSize As Integer, ByRef retVal As Double) As Integer
         Dim j As Double
         Dim tempSum As Double
 
@@ -295,7 +295,7 @@ Partial Public Module mdleDataAccess
         getAverageOfWindow = 0
     End Function
 
-    Private Function getClosestNonBlankCell(ByVal colIndex As Integer, ByVal rowindex As Integer, ByVal TableName As String, Optional ByVal chooseDownIfEqual As Boolean = True) As Object
+    Private Shared Function getClosestNonBlankCell(ByVal colIndex As Integer, ByVal rowindex As Integer, ByVal TableName As String, Optional ByVal chooseDownIfEqual As Boolean = True) As Object
         Dim j As Integer
         Dim up As Integer
         Dim down As Integer
@@ -356,7 +356,7 @@ Partial Public Module mdleDataAccess
     ''' to findWhat. The run must not touch the first or last row, because a neighbour row on each
     ''' side is read.
     ''' </summary>
-    Private Function performInterpolation(ByVal findWhat As Object, ByVal rowIndex As Integer, ByVal colIndex As Integer, ByVal TableName As String) As Object
+    Private Shared Function performInterpolation(ByVal findWhat As Object, ByVal rowIndex As Integer, ByVal colIndex As Integer, ByVal TableName As String) As Object
         Dim dt As DataTable
         Dim interval As Integer
         Dim j As Integer
@@ -425,11 +425,11 @@ Partial Public Module mdleDataAccess
         performInterpolation = 0
     End Function
 
-    Public Function getColumnType(ByVal colIndex As Integer, Optional ByVal tableName As String = "") As NSCOLTYPES
+    Public Shared Function getColumnType(ByVal colIndex As Integer, Optional ByVal tableName As String = "") As NSCOLTYPES
 
     End Function
 
-    Private Function getDatasetID(ByVal dt As DataTable) As Integer
+    Private Shared Function getDatasetID(ByVal dt As DataTable) As Integer
 
     End Function
 
@@ -437,7 +437,7 @@ Partial Public Module mdleDataAccess
     ''' DateTime and String columns default to the symbolic input role, and every other type to
     ''' plain Input.
     ''' </summary>
-    Private Function getDefaultColType(ByRef col As DataColumn) As String
+    Private Shared Function getDefaultColType(ByRef col As DataColumn) As String
         If col.DataType.FullName = "System.DateTime" Then
             getDefaultColType = "Input(Symbolic)"
         ElseIf col.DataType Is System.Type.GetType("System.String") Then
@@ -452,7 +452,7 @@ Partial Public Module mdleDataAccess
     ''' Returns -1 if the table is not in masterDataset, otherwise 0. Clearing only the data keeps
     ''' the columns.
     ''' </summary>
-    Private Function clearTable(ByVal tableName As String, Optional ByVal clearData As Boolean = True, Optional ByVal clearColumns As Boolean = True) As Integer
+    Private Shared Function clearTable(ByVal tableName As String, Optional ByVal clearData As Boolean = True, Optional ByVal clearColumns As Boolean = True) As Integer
         Dim dt As DataTable
 
         If masterDataset.Tables.IndexOf(tableName) = -1 Then
@@ -476,7 +476,7 @@ Partial Public Module mdleDataAccess
     ''' also rebuilds the module-level column arrays to match. Returns -1 with nothing changed when
     ''' there are no definitions, or when the table exists and overwriting is off.
     ''' </summary>
-    Private Function setUpTableSchemaForDataImport(ByVal dr As DataRow, ByVal overwriteDataTableIfExists As Boolean) As Integer
+    Private Shared Function setUpTableSchemaForDataImport(ByVal dr As DataRow, ByVal overwriteDataTableIfExists As Boolean) As Integer
         Dim aCol As DataColumn
         Dim dataTbl As DataTable
         Dim j As Integer
@@ -557,14 +557,14 @@ Partial Public Module mdleDataAccess
         setUpTableSchemaForDataImport = 0
     End Function
 
-    Private Function setUpPreprocessingColumns(ByVal dr As DataRow) As Integer
+    Private Shared Function setUpPreprocessingColumns(ByVal dr As DataRow) As Integer
 
     End Function
 
     ''' <summary>
     ''' Type names are matched case-insensitively, and anything unrecognised maps to Text.
     ''' </summary>
-    Private Function convertArrayOfNSDataTypeToOleDB(ByVal nsArray() As String) As String()
+    Private Shared Function convertArrayOfNSDataTypeToOleDB(ByVal nsArray() As String) As String()
         Dim oleArray() As String
         Dim i As Integer
         Dim tempStr As String
@@ -588,7 +588,7 @@ Partial Public Module mdleDataAccess
         convertArrayOfNSDataTypeToOleDB = oleArray
     End Function
 
-    Private Function getColumnNamesOfDataTable(ByVal dt As DataTable) As String()
+    Private Shared Function getColumnNamesOfDataTable(ByVal dt As DataTable) As String()
         Dim tempArray() As String
         Dim j As Integer
 
@@ -603,7 +603,7 @@ Partial Public Module mdleDataAccess
         Return tempArray
     End Function
 
-    Private Function getColumnTypesOfDataTable(ByVal dt As DataTable) As String()
+    Private Shared Function getColumnTypesOfDataTable(ByVal dt As DataTable) As String()
         Dim tempArray() As String
         Dim j As Integer
 
@@ -621,7 +621,7 @@ Partial Public Module mdleDataAccess
     ''' Given tablename, looks for a corresponding table with a number at the end.  If the name is taken, it suggests a numbered version;
     ''' otherwise it removes characters that are not compatible with the database and CaldeNex
     ''' </summary>
-    Public Function suggestTableName(ByVal tableName As String) As String
+    Public Shared Function suggestTableName(ByVal tableName As String) As String
         Dim ret As String
         Dim loc As Integer
         Dim i As Integer
@@ -705,7 +705,7 @@ Partial Public Module mdleDataAccess
     ''' columns, and all columns of a dataset without a parent, get Input. returnAsString chooses
     ''' the enum name or the enum value.
     ''' </summary>
-    Private Function getColTypes(ByVal datasourceName As String, ByRef retArray() As Object, Optional ByVal returnAsString As Boolean = True) As Integer
+    Private Shared Function getColTypes(ByVal datasourceName As String, ByRef retArray() As Object, Optional ByVal returnAsString As Boolean = True) As Integer
         Dim dsi As DataTable
         Dim dcd As DataTable
         Dim ds As DataTable
@@ -810,7 +810,7 @@ Partial Public Module mdleDataAccess
     ''' Returns -1 when NSDatasetsInfo is missing, -2 when the column definition table is missing,
     ''' and 0 when both exist.
     ''' </summary>
-    Public Function checkForProjectDefTables() As Integer
+    Public Shared Function checkForProjectDefTables() As Integer
         Dim dsi As DataTable
         Dim dcd As DataTable
 
@@ -834,7 +834,7 @@ Partial Public Module mdleDataAccess
     ''' result, or -1 for a missing table or a bad index. DBNull and empty strings are ignored, so
     ''' an all-empty sample counts as numeric.
     ''' </summary>
-    Public Function isColumnNumeric(ByVal datasetName As String, ByVal colIndex As Integer, ByRef result As Boolean, Optional ByVal numRowsToCheck As Integer = 100) As Integer
+    Public Shared Function isColumnNumeric(ByVal datasetName As String, ByVal colIndex As Integer, ByRef result As Boolean, Optional ByVal numRowsToCheck As Integer = 100) As Integer
         Dim dt As DataTable
         Dim i As Integer
 
@@ -869,4 +869,4 @@ Partial Public Module mdleDataAccess
 
 #End Region
 
-End Module
+End Class

@@ -1,0 +1,3 @@
+Public Class frmAboutDataManager
+    Inherits System.Windows.Forms.Form
+End Class

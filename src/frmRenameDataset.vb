@@ -1,0 +1,3 @@
+Public Class frmRenameDataset
+    Inherits System.Windows.Forms.Form
+End Class

@@ -1,0 +1,3 @@
+Public Class frmSampleOptions
+    Inherits System.Windows.Forms.Form
+End Class
