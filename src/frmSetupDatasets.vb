@@ -1135,10 +1135,10 @@ Public Class frmSetupDatasets
             param = Application.ExecutablePath
 
             ' InStr is 1-based and case-insensitive here, so ind - 1 is the length of everything
-            ' before the match, trailing backslash included. Example:
+            ' before the match, trailing separator included; a slash counts as a backslash. Example:
             ' "D:\NS\Wizards\DataManager\DataManager.exe" gives ind = 15, the prefix is
             ' "D:\NS\Wizards\", and the result is "D:\NS\Wizards\NeuralBuilder\NeuralBuilder.exe".
-            ind = InStr(param, "DataManager\DataManager.exe", CompareMethod.Text)
+            ind = InStr(param.Replace("/"c, "\"c), "DataManager\DataManager.exe", CompareMethod.Text)
             If ind <> 0 Then
                 neuralBuilderPath = IO.Path.Combine(param.Substring(0, ind - 1), "NeuralBuilder\NeuralBuilder.exe")
             Else

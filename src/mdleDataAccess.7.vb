@@ -196,7 +196,7 @@ closeBooks:
                 noFileFound = True
                 getExcelDBWorksheetNames = 1018
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo closeBooks
+                GoTo quitApp
             End Try
             Try
 
@@ -206,7 +206,7 @@ closeBooks:
                 noFileFound = True
                 getExcelDBWorksheetNames = 1018
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo CloseWorkbook
+                GoTo closeBooks
             End Try
             Try
                 xlSheets = xlapp.Worksheets
@@ -215,7 +215,7 @@ closeBooks:
                 getExcelDBWorksheetNames = 1019
                 noFileFound = True
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo closeSheets
+                GoTo CloseWorkbook
             End Try
             If retWSNames Is Nothing Then
                 ' VB ReDim takes an upper bound, so this holds sheetCount + 1 slots and the last
@@ -257,6 +257,7 @@ CloseWorkbook:
 closeBooks:
             Marshal.ReleaseComObject(xlBooks)
             xlBooks = Nothing
+quitApp:
         End If
         xlapp.Quit()
         Marshal.ReleaseComObject(xlapp)
@@ -289,6 +290,14 @@ closeBooks:
         Dim dataFound As Boolean
 
 
+        ' Detection may change the delimiters, the rows to skip and the header flag, so it runs
+        ' before they are used.
+        If skipSchemaSetup = False AndAlso autoDetectDelimiters = True Then
+            If detectDelimiters(allRows, mydelimiter, numRowstoSkip, fieldNamesExist) <> 0 Then
+                Return -1
+            End If
+        End If
+
         If fieldNamesExist = True Then
             ' Skips the header line when present. For example, LBound 0, a header and
             ' numRowstoSkip 2 give s_index 3.
@@ -315,11 +324,6 @@ closeBooks:
         If skipSchemaSetup = False Then
             If masterDataset.Tables(tableName).Columns.Count > 1 Then
                 masterDataset.Tables(tableName).Columns.Clear()
-                If autoDetectDelimiters = True Then
-                    If detectDelimiters(allRows, mydelimiter, numRowstoSkip, fieldNamesExist) <> 0 Then
-                        Return -1
-                    End If
-                End If
             End If
 
 
@@ -425,9 +429,9 @@ closeBooks:
                                                         Optional ByRef numChars As Integer = Nothing) As String
 
         Dim temp() As String
-        ' Only a backslash counts as a separator. A path without one returns the whole string as
-        ' the name.
-        temp = fileLocation.Split("\")
+        ' A backslash or a slash counts as a separator. A path without one returns the whole
+        ' string as the name.
+        temp = fileLocation.Split("\"c, "/"c)
 
         If setChosenDatasourceName = True Then
             chosenDatasourceName = temp(UBound(temp))

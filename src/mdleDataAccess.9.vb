@@ -630,6 +630,7 @@ Partial Public Class mdleDataAccess
         ' 999. A trailing non-zero digit is replaced, so "Data3" tries "Data1" first.
         If masterDataset.Tables.IndexOf(tableName) <> -1 Or tableName = "" Then
             i = 1
+            ret = tableName & i
             If tableName <> "" Then
                 Try
                     If CInt(Right(tableName, 1)) <> 0 Then

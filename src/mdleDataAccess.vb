@@ -32,7 +32,6 @@ Partial Public Class mdleDataAccess
     Public Shared dbName As String
     Public Shared dbType As Integer
     Public Shared num_of_datasources As Integer
-    Public Declare Function translateSymbols Lib "NSSYMBOL.DLL" (ByVal filename As String, ByVal numExemplars As Long) As Integer
     Public Shared datasourceNames() As String
     Public Shared databaseLocation As String
     Public Shared databaseType As NSDBTypes
