@@ -60,6 +60,12 @@ Public Class frmCorrelation
             End If
         Next
 
+        ' One column has nothing to be correlated with.
+        If cmbColumns.Items.Count < 2 Then
+            logError("Correlation needs at least two numeric columns that are not skipped.")
+            Me.Close()
+            Return -1
+        End If
 
         If columnName = "" Then
             columnName = cmbColumns.Items(0).ToString

@@ -26,6 +26,30 @@ Partial Class frmShowData
     Friend WithEvents grdfMasterGrid As C1.Win.C1FlexGrid.C1FlexGrid
     Friend WithEvents crtMaster As C1.Win.C1Chart.C1Chart
     Friend WithEvents cmbInputOrDesired As System.Windows.Forms.ComboBox
+    Friend WithEvents cmnuPreProcess As System.Windows.Forms.ContextMenu
+    Friend WithEvents mnuCorrelation As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSummaryStats As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDatasetSummary As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSep1 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuCleanData As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuMovingAverage As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuShift As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuTransforms As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDifference As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPercentDifference As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSymbolTranslation As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuManageColumns As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSep2 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPlot As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuScatterPlot As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSep3 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPartitionData As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuPartitionBatch As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSample As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRandomizeRows As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuSep4 As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuRenameDataset As System.Windows.Forms.MenuItem
+    Friend WithEvents mnuDeleteDataset As System.Windows.Forms.MenuItem
     'NOTE: The following procedure is required by the Windows Form Designer
     'It can be modified using the Windows Form Designer.
     'Do not modify it using the code editor.
@@ -41,6 +65,30 @@ Partial Class frmShowData
         Me.grdfMasterGrid = New C1.Win.C1FlexGrid.C1FlexGrid
         Me.crtMaster = New C1.Win.C1Chart.C1Chart
         Me.cmbInputOrDesired = New System.Windows.Forms.ComboBox
+        Me.cmnuPreProcess = New System.Windows.Forms.ContextMenu
+        Me.mnuCorrelation = New System.Windows.Forms.MenuItem
+        Me.mnuSummaryStats = New System.Windows.Forms.MenuItem
+        Me.mnuDatasetSummary = New System.Windows.Forms.MenuItem
+        Me.mnuSep1 = New System.Windows.Forms.MenuItem
+        Me.mnuCleanData = New System.Windows.Forms.MenuItem
+        Me.mnuMovingAverage = New System.Windows.Forms.MenuItem
+        Me.mnuShift = New System.Windows.Forms.MenuItem
+        Me.mnuTransforms = New System.Windows.Forms.MenuItem
+        Me.mnuDifference = New System.Windows.Forms.MenuItem
+        Me.mnuPercentDifference = New System.Windows.Forms.MenuItem
+        Me.mnuSymbolTranslation = New System.Windows.Forms.MenuItem
+        Me.mnuManageColumns = New System.Windows.Forms.MenuItem
+        Me.mnuSep2 = New System.Windows.Forms.MenuItem
+        Me.mnuPlot = New System.Windows.Forms.MenuItem
+        Me.mnuScatterPlot = New System.Windows.Forms.MenuItem
+        Me.mnuSep3 = New System.Windows.Forms.MenuItem
+        Me.mnuPartitionData = New System.Windows.Forms.MenuItem
+        Me.mnuPartitionBatch = New System.Windows.Forms.MenuItem
+        Me.mnuSample = New System.Windows.Forms.MenuItem
+        Me.mnuRandomizeRows = New System.Windows.Forms.MenuItem
+        Me.mnuSep4 = New System.Windows.Forms.MenuItem
+        Me.mnuRenameDataset = New System.Windows.Forms.MenuItem
+        Me.mnuDeleteDataset = New System.Windows.Forms.MenuItem
         Me.pnlTop.SuspendLayout()
         CType(Me.grdfMasterGrid, System.ComponentModel.ISupportInitialize).BeginInit()
         CType(Me.crtMaster, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -130,6 +178,7 @@ Partial Class frmShowData
         Me.grdfMasterGrid.AllowDragging = C1.Win.C1FlexGrid.AllowDraggingEnum.None
         Me.grdfMasterGrid.AllowSorting = C1.Win.C1FlexGrid.AllowSortingEnum.None
         Me.grdfMasterGrid.BackColor = System.Drawing.SystemColors.Window
+        Me.grdfMasterGrid.ContextMenu = Me.cmnuPreProcess
         Me.grdfMasterGrid.Dock = System.Windows.Forms.DockStyle.Fill
         Me.grdfMasterGrid.Location = New System.Drawing.Point(0, 32)
         Me.grdfMasterGrid.Name = "grdfMasterGrid"
@@ -144,6 +193,125 @@ Partial Class frmShowData
         Me.cmbInputOrDesired.Size = New System.Drawing.Size(121, 21)
         Me.cmbInputOrDesired.TabIndex = 4
         Me.cmbInputOrDesired.Visible = False
+        '
+        'cmnuPreProcess
+        '
+        Me.cmnuPreProcess.MenuItems.AddRange(New System.Windows.Forms.MenuItem() {Me.mnuCorrelation, Me.mnuSummaryStats, Me.mnuDatasetSummary, Me.mnuSep1, Me.mnuCleanData, Me.mnuMovingAverage, Me.mnuShift, Me.mnuTransforms, Me.mnuDifference, Me.mnuPercentDifference, Me.mnuSymbolTranslation, Me.mnuManageColumns, Me.mnuSep2, Me.mnuPlot, Me.mnuScatterPlot, Me.mnuSep3, Me.mnuPartitionData, Me.mnuPartitionBatch, Me.mnuSample, Me.mnuRandomizeRows, Me.mnuSep4, Me.mnuRenameDataset, Me.mnuDeleteDataset})
+        '
+        'mnuCorrelation
+        '
+        Me.mnuCorrelation.Index = 0
+        Me.mnuCorrelation.Text = "Correlation..."
+        '
+        'mnuSummaryStats
+        '
+        Me.mnuSummaryStats.Index = 1
+        Me.mnuSummaryStats.Text = "Summary Statistics..."
+        '
+        'mnuDatasetSummary
+        '
+        Me.mnuDatasetSummary.Index = 2
+        Me.mnuDatasetSummary.Text = "Dataset Summary..."
+        '
+        'mnuSep1
+        '
+        Me.mnuSep1.Index = 3
+        Me.mnuSep1.Text = "-"
+        '
+        'mnuCleanData
+        '
+        Me.mnuCleanData.Index = 4
+        Me.mnuCleanData.Text = "Clean Data..."
+        '
+        'mnuMovingAverage
+        '
+        Me.mnuMovingAverage.Index = 5
+        Me.mnuMovingAverage.Text = "Moving Average..."
+        '
+        'mnuShift
+        '
+        Me.mnuShift.Index = 6
+        Me.mnuShift.Text = "Shift..."
+        '
+        'mnuTransforms
+        '
+        Me.mnuTransforms.Index = 7
+        Me.mnuTransforms.Text = "Transforms..."
+        '
+        'mnuDifference
+        '
+        Me.mnuDifference.Index = 8
+        Me.mnuDifference.Text = "Difference"
+        '
+        'mnuPercentDifference
+        '
+        Me.mnuPercentDifference.Index = 9
+        Me.mnuPercentDifference.Text = "Percent Difference"
+        '
+        'mnuSymbolTranslation
+        '
+        Me.mnuSymbolTranslation.Index = 10
+        Me.mnuSymbolTranslation.Text = "Symbol Translation"
+        '
+        'mnuManageColumns
+        '
+        Me.mnuManageColumns.Index = 11
+        Me.mnuManageColumns.Text = "Manage Columns..."
+        '
+        'mnuSep2
+        '
+        Me.mnuSep2.Index = 12
+        Me.mnuSep2.Text = "-"
+        '
+        'mnuPlot
+        '
+        Me.mnuPlot.Index = 13
+        Me.mnuPlot.Text = "Plot..."
+        '
+        'mnuScatterPlot
+        '
+        Me.mnuScatterPlot.Index = 14
+        Me.mnuScatterPlot.Text = "Scatter Plot..."
+        '
+        'mnuSep3
+        '
+        Me.mnuSep3.Index = 15
+        Me.mnuSep3.Text = "-"
+        '
+        'mnuPartitionData
+        '
+        Me.mnuPartitionData.Index = 16
+        Me.mnuPartitionData.Text = "Partition..."
+        '
+        'mnuPartitionBatch
+        '
+        Me.mnuPartitionBatch.Index = 17
+        Me.mnuPartitionBatch.Text = "Batch Partition..."
+        '
+        'mnuSample
+        '
+        Me.mnuSample.Index = 18
+        Me.mnuSample.Text = "Sample..."
+        '
+        'mnuRandomizeRows
+        '
+        Me.mnuRandomizeRows.Index = 19
+        Me.mnuRandomizeRows.Text = "Randomize Rows"
+        '
+        'mnuSep4
+        '
+        Me.mnuSep4.Index = 20
+        Me.mnuSep4.Text = "-"
+        '
+        'mnuRenameDataset
+        '
+        Me.mnuRenameDataset.Index = 21
+        Me.mnuRenameDataset.Text = "Rename Dataset..."
+        '
+        'mnuDeleteDataset
+        '
+        Me.mnuDeleteDataset.Index = 22
+        Me.mnuDeleteDataset.Text = "Delete Dataset"
         '
         'frmShowData
         '

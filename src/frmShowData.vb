@@ -364,4 +364,199 @@ Public Class frmShowData
     Private Sub btnSaveAllDatasets_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSaveAllDatasets.Click
         fProject.mnuSaveAll.PerformClick()
     End Sub
+
+#Region "Grid menu"
+    ' Each item acts on the shown dataset and the selected grid column c, which is table column c - 1.
+
+    Private Sub cmnuPreProcess_Popup(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmnuPreProcess.Popup
+        For Each m As MenuItem In cmnuPreProcess.MenuItems
+            m.Enabled = Not gridEmpty
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The table index of the selected column, or -1 after a message when none is selected.
+    ''' </summary>
+    Private Function selectedColumn() As Integer
+        Dim c As Integer = grdfMasterGrid.Selection.c1
+        If c < 1 Or c > masterDataset.Tables(chosenDatasourceName).Columns.Count Then
+            MsgBox("Select a column first.", MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+            Return -1
+        End If
+        Return c - 1
+    End Function
+
+    ''' <summary>
+    ''' The caption of the selected column, or "" when none is selected.
+    ''' </summary>
+    Private Function selectedColumnName() As String
+        Dim c As Integer = grdfMasterGrid.Selection.c1
+        If c < 1 Or c > masterDataset.Tables(chosenDatasourceName).Columns.Count Then Return ""
+        Return grdfMasterGrid.Cols(c).Caption
+    End Function
+
+    ''' <summary>
+    ''' After a job that changes the data: shows the error of a failed job, or marks the project
+    ''' unsaved, and shows the current dataset again.
+    ''' </summary>
+    Private Sub afterDataJob(ByVal result As Integer)
+        If result <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Critical, fProject.messageBoxTitle)
+        Else
+            fProject.projIsSaved = False
+        End If
+        If populateMasterGrid(chosenDatasourceName, Not showTags, _rowsToFill) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Critical, fProject.messageBoxTitle)
+        End If
+        fProject.showHideDatasetMenuItems(True)
+    End Sub
+
+    Private Sub mnuCorrelation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCorrelation.Click
+        fProject.fCorrelation = New frmCorrelation
+        fProject.fCorrelation.fProject = fProject
+        fProject.fCorrelation.fShowData = Me
+        If fProject.fCorrelation.setUpControlsOnForm(chosenDatasourceName, selectedColumnName()) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuSummaryStats_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSummaryStats.Click
+        fProject.fSummaryStats = New frmSummaryStats
+        fProject.fSummaryStats.fProject = fProject
+        fProject.fSummaryStats.fShowData = Me
+        If fProject.fSummaryStats.setUpControlsOnForm(chosenDatasourceName, True, selectedColumnName()) <> 0 Then
+            fProject.fWait.Hide()
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuDatasetSummary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDatasetSummary.Click
+        fProject.fDatasetSummary = New frmDatasetSummary
+        fProject.fDatasetSummary.fProject = fProject
+        If fProject.fDatasetSummary.setUpControlsOnForm(chosenDatasourceName, True) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuCleanData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCleanData.Click
+        fProject.fCleanData = New frmCleanData
+        fProject.fCleanData.fProject = fProject
+        fProject.fCleanData.fShowData = Me
+        fProject.fCleanData.setUpForm(chosenDatasourceName, selectedColumnName())
+    End Sub
+
+    Private Sub mnuMovingAverage_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuMovingAverage.Click
+        Dim c As Integer = selectedColumn()
+        If c = -1 Then Exit Sub
+        If fProject.fMovingAverage Is Nothing OrElse fProject.fMovingAverage.IsDisposed Then fProject.fMovingAverage = New frmMovingAverage
+        fProject.fMovingAverage.fProject = fProject
+        fProject.fMovingAverage.fShowData = Me
+        If fProject.fMovingAverage.setUpControlsOnForm(chosenDatasourceName, c) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuShift_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuShift.Click
+        Dim c As Integer = selectedColumn()
+        If c = -1 Then Exit Sub
+        If fProject.fShift Is Nothing OrElse fProject.fShift.IsDisposed Then fProject.fShift = New frmShift
+        fProject.fShift.fProject = fProject
+        fProject.fShift.fShowData = Me
+        If fProject.fShift.setUpControlsOnForm(chosenDatasourceName, c) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuTransforms_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTransforms.Click
+        fProject.fTransforms = New frmComputedColumns
+        fProject.fTransforms.fProject = fProject
+        fProject.fTransforms.fShowData = Me
+        If fProject.fTransforms.setUpControlsOnForm(chosenDatasourceName, selectedColumnName()) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuDifference_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDifference.Click, mnuPercentDifference.Click
+        Dim c As Integer = selectedColumn()
+        If c = -1 Then Exit Sub
+        If sender Is mnuDifference Then
+            afterDataJob(addDifferenceColumn(c, NS_PREPROCESS.Difference, chosenDatasourceName))
+        Else
+            afterDataJob(addDifferenceColumn(c, NS_PREPROCESS.PercentDifference, chosenDatasourceName))
+        End If
+    End Sub
+
+    Private Sub mnuSymbolTranslation_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSymbolTranslation.Click
+        Dim c As Integer = selectedColumn()
+        If c = -1 Then Exit Sub
+        afterDataJob(addSymbolTranslatedColumns(c, chosenDatasourceName))
+    End Sub
+
+    Private Sub mnuManageColumns_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuManageColumns.Click
+        fProject.fManageColumns = New frmManageColumns
+        fProject.fManageColumns.fProject = fProject
+        fProject.fManageColumns.fShowData = Me
+        If fProject.fManageColumns.setUpControlsOnForm(chosenDatasourceName, selectedColumnName()) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuPlot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPlot.Click
+        fProject.mnuPlotSettings.PerformClick()
+    End Sub
+
+    Private Sub mnuScatterPlot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuScatterPlot.Click
+        Dim c2 As Integer = grdfMasterGrid.Selection.c2
+        Dim secondColumn As String = ""
+        If c2 > grdfMasterGrid.Selection.c1 And c2 <= masterDataset.Tables(chosenDatasourceName).Columns.Count Then secondColumn = grdfMasterGrid.Cols(c2).Caption
+        fProject.fScatterPlot = New frmScatterPlot
+        fProject.fScatterPlot.fProject = fProject
+        fProject.fScatterPlot.fShowData = Me
+        fProject.fScatterPlot.setUpControlsOnForm(chosenDatasourceName, selectedColumnName(), secondColumn)
+    End Sub
+
+    Private Sub mnuPartitionData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPartitionData.Click
+        fProject.fPartitionData = New frmPartitionData
+        fProject.fPartitionData.fProject = fProject
+        fProject.fPartitionData.fShowData = Me
+        If fProject.fPartitionData.initializeAndSetupForm(chosenDatasourceName) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuPartitionBatch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuPartitionBatch.Click
+        fProject.fPartitionBatch = New frmPartitionDataMultiple
+        fProject.fPartitionBatch.fProject = fProject
+        If fProject.fPartitionBatch.setUpControlsOnForm(chosenDatasourceName) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuSample_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSample.Click
+        fProject.fSample = New frmSampleOptions
+        fProject.fSample.fProject = fProject
+        fProject.fSample.fShowData = Me
+        If fProject.fSample.setUpControlsOnForm(chosenDatasourceName) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuRandomizeRows_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRandomizeRows.Click
+        afterDataJob(addRandomizeRowsTable(chosenDatasourceName, "", True))
+    End Sub
+
+    Private Sub mnuRenameDataset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRenameDataset.Click
+        fProject.fRenameDataset = New frmRenameDataset
+        fProject.fRenameDataset.fProject = fProject
+        fProject.fRenameDataset.fShowData = Me
+        If fProject.fRenameDataset.setUpControlsOnForm(chosenDatasourceName) <> 0 Then
+            MsgBox(lastError, MsgBoxStyle.Exclamation, fProject.messageBoxTitle)
+        End If
+    End Sub
+
+    Private Sub mnuDeleteDataset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteDataset.Click
+        fProject.deleteDataset(chosenDatasourceName)
+        fProject.showHideDatasetMenuItems(True)
+    End Sub
+#End Region
 End Class

@@ -376,12 +376,16 @@ Partial Public Class mdleDataAccess
         Else
             Return 0
         End If
-' Reached on abort or on an exception. The column held in addedColumn is removed from the table
-' and disposed, and -1 is returned. Finished has already been raised before the jump, so it is not
-' raised again here.
+' Reached on abort or on an exception. A new column is removed from the table and disposed; an
+' in-place run puts the column's values back. -1 is returned. Finished has already been raised
+' before the jump, so it is not raised again here.
 Finished:
-        dt.Columns.Remove(addedColumn)
-        addedColumn.Dispose()
+        If addAsNewColumn Then
+            dt.Columns.Remove(addedColumn)
+            addedColumn.Dispose()
+        Else
+            dt.RejectChanges()
+        End If
         Return -1
     End Function
 
@@ -440,24 +444,23 @@ Finished:
         Try
             'Write the normalized data into the new column
 
-            For x = 1 To total_items - 1
-                ' ShiftType 1 fills row x from row x + ShiftValue, and ShiftType 2 fills row x +
-                ' ShiftValue from row x. Any other ShiftType writes nothing.
+            For x = 0 To total_items - 1
+                ' ShiftType 1 fills row x from row x + ShiftValue of the source column, and
+                ' ShiftType 2 fills row x from row x - ShiftValue. Rows with no source row get 0.
+                ' Any other ShiftType writes nothing.
                 If ShiftType = 1 Then
-                    'skip the last
-                    If x < ShiftValue Then
-                        colDataColumn.Rows(total_items - x).Item(addedColumnName) = 0
+                    If x + ShiftValue > total_items - 1 Then
+                        colDataColumn.Rows(x).Item(addedColumnName) = 0
+                    Else
+                        colDataColumn.Rows(x).Item(addedColumnName) = colDataColumn.Rows(x + ShiftValue).Item(columnIndex)
                     End If
-                    ' An index past the last row throws. The Catch below handles it by removing
-                    ' the column and returning -1.
-                    colDataColumn.Rows(x).Item(addedColumnName) = colDataColumn.Rows(x + ShiftValue).Item(addedColumnName)
                 End If
                 If ShiftType = 2 Then
-                    'skip the last
                     If x < ShiftValue Then
                         colDataColumn.Rows(x).Item(addedColumnName) = 0
+                    Else
+                        colDataColumn.Rows(x).Item(addedColumnName) = colDataColumn.Rows(x - ShiftValue).Item(columnIndex)
                     End If
-                    colDataColumn.Rows(x + ShiftValue).Item(addedColumnName) = colDataColumn.Rows(x).Item(addedColumnName)
                 End If
 
                 If raiseEvents Then

@@ -280,6 +280,7 @@ Public Shared Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optio
     If tableName = "" Then tableName = chosenDatasourceName
     Dim colData As Object() = getColumnData(colIndex, tableName, _
      mdleDataAccess.NSCOLTYPES.InputSymbolic)
+    If Not IsArray(colData) Then Return -1
 
     Dim sourceTable As DataTable
     If masterDataset.Tables.IndexOf(tableName) = -1 Then
@@ -489,25 +490,25 @@ Public Shared Function fillBlanksInDataTable(ByVal findWhat As Object, ByVal col
         Case NS_FILLBLANKS.ColumnAverage
             ' The column mean is computed once, before any cell is changed, so cells filled
             ' earlier do not affect the value used for later ones.
-            fillValue = getColumnStats(colIndex, NS_COLSTATS.Mean)
+            fillValue = getColumnStats(colIndex, NS_COLSTATS.Mean, TableName)
         Case NS_FILLBLANKS.RandomValue
             ' max is read once. Each blank cell then gets its own value from 0 up to, but not
             ' including, max.
-            max = CType(getColumnStats(colIndex, NS_COLSTATS.Max), Double)
+            max = CType(getColumnStats(colIndex, NS_COLSTATS.Max, TableName), Double)
             fillValue = max * Rnd()
     End Select
     Dim atleastOneSymbolColumnChosen As Boolean
-    Dim fillValueIsString As Boolean = Not IsNumeric(fillValue)
+    Dim fillValueIsString As Boolean = fillType = NS_FILLBLANKS.UserDefinedValue AndAlso Not IsNumeric(fillValue)
     Dim NSDatasetColDef As DataTable = masterDataset.Tables("NSDatasetsColdef")
     Dim rows() As DataRow
-    rows = NSDatasetColDef.Select("DatasetName='" & Replace(chosenDatasourceName, "'", "''") & _
+    rows = NSDatasetColDef.Select("DatasetName='" & Replace(TableName, "'", "''") & _
      "' AND colName='" & Replace(data.Columns(colIndex).ColumnName, "'", "''") & "'")
     If rows.GetLength(0) < 1 Then
         mdleErrorHandling.logError("Cannot find column definition. Project might be corrupted.")
         Return -1
     End If
     atleastOneSymbolColumnChosen = False
-    ' A string fill value is allowed only when the column's type contains "symbolic".
+    ' A string user-defined value is allowed only when the column's type contains "symbolic".
     If InStr(rows(0).Item("colType").ToString.ToLower, "symbolic", CompareMethod.Text) <> 0 Then
         atleastOneSymbolColumnChosen = True
     End If
@@ -528,7 +529,8 @@ Public Shared Function fillBlanksInDataTable(ByVal findWhat As Object, ByVal col
                         'check for preceeding and procedding non-blank values
                         'if both exist then interpolate
                         'store the interpolated value in the required cell attribute
-                        If performInterpolation(findWhat, i, colIndex, TableName) <> 0 Then
+                        ' The cell itself is passed, so a blank cell is searched for as DBNull.
+                        If performInterpolation(data.Rows(i).Item(colIndex), i, colIndex, TableName) <> 0 Then
                             Return -1
                         End If
                     Case NS_FILLBLANKS.ClosestValueInColumn

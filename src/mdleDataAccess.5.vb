@@ -82,6 +82,8 @@ Partial Public Class mdleDataAccess
         End If
 
         newTable = masterTable.Clone()
+        ' Kept to put the moved rows back, in their order, if the user aborts.
+        Dim masterCopy As DataTable = masterTable.Copy()
 
         For rowNum = 0 To numRowsToPartition - 1
 
@@ -176,7 +178,9 @@ Partial Public Class mdleDataAccess
 
 ProcessingAborted:
         newTable.Dispose()
-        masterTable.RejectChanges()
+        masterTable.Clear()
+        masterTable.Merge(masterCopy)
+        masterTable.AcceptChanges()
 
         Return -1
 

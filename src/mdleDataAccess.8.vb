@@ -557,7 +557,7 @@ Partial Public Class mdleDataAccess
                 Optional ByVal tableName As String = "", _
                 Optional ByVal colType As NSCOLTYPES = NSCOLTYPES.Input) As Object
         'Returns the data column defined by columnindex from masterDatabase
-        'Returns -1 if data not found
+        'Returns Nothing if data not found
         '
 
         Dim i As Integer
@@ -569,7 +569,7 @@ Partial Public Class mdleDataAccess
             tableRef = masterDataset.Tables(chosenDatasourceName)
         Else
             If masterDataset.Tables.IndexOf(tableName) = -1 Then
-                Return -1
+                Return Nothing
             Else
                 tableRef = masterDataset.Tables(tableName)
             End If
@@ -579,7 +579,7 @@ Partial Public Class mdleDataAccess
         numOfColumns = tableRef.Columns.Count
 
         If (columnIndex < 0) Or (columnIndex > numOfColumns - 1) Then
-            Return (-1)
+            Return Nothing
         End If
 
         ReDim columnData(0 To numOfRows - 1)
@@ -591,24 +591,24 @@ Partial Public Class mdleDataAccess
                         columnData(i) = CSng(tableRef.Rows(i).Item(columnIndex))
                     Catch ex As Exception
                         ' A DBNull cell is skipped and its entry stays Nothing. Any other
-                        ' conversion error aborts with -1.
+                        ' conversion error aborts with Nothing.
                         If InStr(ex.ToString(), "DBNull", CompareMethod.Text) = 0 Then
                             mdleErrorHandling.logError(ex.ToString)
-                            Return (-1)
+                            Return Nothing
                         End If
                         'we'll assume the row gets deleted
                     End Try
                 Next i
             Else
                 For i = 0 To numOfRows - 1
-                    ' CStr of a DBNull cell throws, and the outer handler turns that into -1.
+                    ' CStr of a DBNull cell throws, and the outer handler turns that into Nothing.
                     columnData(i) = CStr(tableRef.Rows(i).Item(columnIndex))
                 Next i
 
             End If
         Catch ex As Exception
             mdleErrorHandling.logError(ex.ToString)
-            Return -1
+            Return Nothing
         End Try
 
         Return columnData

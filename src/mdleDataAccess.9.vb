@@ -68,8 +68,8 @@ Partial Public Class mdleDataAccess
             Exit Function
         End If
 
-        col1Avg = getColumnStats(column1Index, NS_COLSTATS.Mean)
-        col2Avg = getColumnStats(column2Index, NS_COLSTATS.Mean)
+        col1Avg = getColumnStats(column1Index, NS_COLSTATS.Mean, datasetName)
+        col2Avg = getColumnStats(column2Index, NS_COLSTATS.Mean, datasetName)
 
         tempType = System.Type.GetType("System.Single")
         If col1Avg.GetType Is tempType Then
@@ -120,11 +120,11 @@ Partial Public Class mdleDataAccess
     End Function
 
     ''' <summary>
-    ''' Statistics for one column of the chosen datasource, never a named dataset. Variance is the
+    ''' Statistics for one column of tableName, by default the chosen datasource. Variance is the
     ''' population form, dividing by the row count. An unlisted type returns 0.
     ''' </summary>
     Public Shared Function getColumnStats(ByVal columnIndex As Integer, _
-                                    ByVal type As NS_COLSTATS) As Object
+                                    ByVal type As NS_COLSTATS, Optional ByVal tableName As String = "") As Object
         Dim mean As Double
         Dim sum As Double
         Dim i As Integer
@@ -140,7 +140,8 @@ Partial Public Class mdleDataAccess
         Dim dt As DataTable
 
         singleType = System.Type.GetType("System.Single")
-        dt = masterDataset.Tables(chosenDatasourceName)
+        If tableName = "" Then tableName = chosenDatasourceName
+        dt = masterDataset.Tables(tableName)
 
         ' Max and min start from the first row so that an all-negative column still gets the right
         ' max. If that cell cannot be read, both start at 0.
@@ -336,13 +337,16 @@ Partial Public Class mdleDataAccess
                 Exit For
             End If
         Next
-        If down > up Then
+        ' A side without a non-null row counts as infinitely far.
+        If down = 0 Then down = Integer.MaxValue
+        If up = 0 Then up = Integer.MaxValue
+        If down < up Then
             getClosestNonBlankCell = downVal
         ElseIf down = up Then
             If chooseDownIfEqual Then
-                getClosestNonBlankCell = upVal
-            Else
                 getClosestNonBlankCell = downVal
+            Else
+                getClosestNonBlankCell = upVal
             End If
         Else
             getClosestNonBlankCell = upVal
@@ -416,10 +420,10 @@ Partial Public Class mdleDataAccess
 
         ' The slope spreads the gap between the known values on either side of the run over the
         ' rows from pointA - 1 to pointB + 1. Rows 3 to 5 bounded by 10 at row 2 and 20 at row 6
-        ' give (20 - 10) / 4 = 2.5 per row.
+        ' give (20 - 10) / 4 = 2.5 per row, so 12.5, 15 and 17.5.
         increment = (dt.Rows(pointB + 1).Item(colIndex) - dt.Rows(pointA - 1).Item(colIndex)) / (pointB + 1 - (pointA - 1))
         For j = pointA To pointB
-            dt.Rows(j).Item(colIndex) = (increment * (j - pointA)) + dt.Rows(pointA - 1).Item(colIndex)
+            dt.Rows(j).Item(colIndex) = (increment * (j - pointA + 1)) + dt.Rows(pointA - 1).Item(colIndex)
         Next
 
         performInterpolation = 0
