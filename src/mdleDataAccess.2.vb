@@ -477,19 +477,18 @@ Partial Public Class mdleDataAccess
         End If
 
         '3. update/insert data into the ISAM through the dataadapter
-        Try
-            ' Update inserts only rows whose RowState is Added. An error here is logged but not
-            ' returned.
-            myDataAdapter.Update(dt2)
-        Catch ex As Exception
-            logError(ex.ToString)
-        End Try
-
-        'now we need to merge the updated table from the textfile back into the masterdataset dataset object
+        ' Update inserts only rows whose RowState is Added, so it is given a copy holding every row
+        ' as Added.
         dt3 = dt2.Clone
         For i = 0 To dt2.Rows.Count - 1
             dt3.Rows.Add(dt2.Rows(i).ItemArray)
         Next
+        Try
+            ' An error here is logged but not returned.
+            myDataAdapter.Update(dt3)
+        Catch ex As Exception
+            logError(ex.ToString)
+        End Try
 
         Try
             myCommand.Dispose()

@@ -284,7 +284,7 @@ quitApp:
         Dim i As Integer
         Dim e_index As Integer
         Dim j As Integer
-        Dim rowsArr As Object
+        Dim rowsArr As Object()
         Dim myRow As DataRow
         Dim ex As Exception
         Dim dataFound As Boolean
