@@ -652,13 +652,14 @@ Partial Public Class mdleDataAccess
             Return -1
         End If
 
-        ' The file's schema and data are read into the shared dataset, including the
-        ' NSDatasetsInfo table that lists the datasets to load.
-        masterDataset.ReadXml(filePath, XmlReadMode.ReadSchema)
-
         'open up each table:
 
         Try
+            ' The file's schema and data are read into the shared dataset, including the
+            ' NSDatasetsInfo table that lists the datasets to load. A tab or space delimiter is
+            ' written as a bare whitespace value, which reading drops, so it is read as a
+            ' character reference.
+            masterDataset.ReadXml(New StringReader(File.ReadAllText(filePath).Replace(">" & vbTab & "</", ">&#9;</").Replace("> </", ">&#32;</")), XmlReadMode.ReadSchema)
             Dim infoTable As DataTable = masterDataset.Tables("NSDatasetsInfo")
             ' Datasets load in the order of their info rows. The first one that fails stops the
             ' rest and returns -1.
