@@ -25,6 +25,11 @@ Public Class frmComputedColumns
     End If
 
     populateComboBoxWithColumnNames()
+    If cmbColumns.Items.Count < 1 Then
+      logError("Transforms need at least one numeric column that is not skipped.")
+      Me.Close()
+      Return -1
+    End If
 
     If columnName = "" Then
       ' An empty or unlisted column name falls back to the first listed column, so at least one
@@ -69,6 +74,7 @@ Public Class frmComputedColumns
 
     If masterDataset.Tables(datasetName).Columns.IndexOf(cmbColumns.Text) = -1 Then
       MsgBox("Cannot find column in column collection of the dataset.", MsgBoxStyle.Critical, fProject.messageBoxTitle)
+      Exit Sub
     End If
 
     Dim transform As NS_TRANSFORMS
@@ -89,6 +95,7 @@ Public Class frmComputedColumns
       Case "lineartanh" : transform = NS_TRANSFORMS.LinearTanh
       Case Else
         MsgBox("Unknown transformation", MsgBoxStyle.Critical, fProject.messageBoxTitle)
+        Exit Sub
     End Select
 
     ' A True result means failure, with the message in lastError. The grid is refreshed either

@@ -150,8 +150,9 @@ Partial Public Class frmPartitionData
         Dim errorcode As Integer = createDataset(tbChildDatasetLabel.Text, Me.parentDatasetName, partitionType, params, "", False)
         If errorcode <> 0 Then
             MsgBox(lastError)
+        Else
+            chosenDatasourceName = tbChildDatasetLabel.Text
         End If
-        chosenDatasourceName = tbChildDatasetLabel.Text
         fProject.projIsSaved = False
         fProject.Text = fProject.messageBoxTitle & " - [" & fProject.projName & "*]"
 

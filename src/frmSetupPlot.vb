@@ -61,6 +61,12 @@ Public Class frmSetupPlot
                     End If
                 End If
             Next
+            If lbColumns.Items.Count < 1 Then
+                MsgBox("Cannot plot " & datasetName & ". It has no numeric column that is not skipped.")
+                fProject.fWait.Hide()
+                Me.Close()
+                Exit Sub
+            End If
 
             'If requested column name is a blank string, the interface was called from within
             ' not from the columns menu of the data grid, so reselect the first column

@@ -555,7 +555,9 @@ Public Class frmShowData
     End Sub
 
     Private Sub mnuDeleteDataset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuDeleteDataset.Click
-        fProject.deleteDataset(chosenDatasourceName)
+        Dim datasetName As String = chosenDatasourceName
+        fProject.deleteDataset(datasetName)
+        If masterDataset.Tables.IndexOf(datasetName) = -1 Then fProject.projIsSaved = False
         fProject.showHideDatasetMenuItems(True)
     End Sub
 #End Region

@@ -116,13 +116,13 @@ Public Class frmSummaryStats
                     Dim SD As Double, AVG As Double, min As Double, MAX As Double
                     Dim var As Double, sum As Double
 
-                    AVG = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.Mean)
-                    SD = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.StandardDeviation)
+                    AVG = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.Mean, sourceDataset)
+                    SD = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.StandardDeviation, sourceDataset)
                     ' Variance is the square of the standard deviation, e.g. SD 2.5 gives 6.25.
                     var = SD * SD
-                    min = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.Min)
-                    MAX = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.Max)
-                    sum = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.Sum)
+                    min = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.Min, sourceDataset)
+                    MAX = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.Max, sourceDataset)
+                    sum = getColumnStats(sourceTable.Columns.IndexOf(colName), NS_COLSTATS.Sum, sourceDataset)
 
                     'fill in data in grid
                     grdfSummary.Item(3, 2) = "Numeric"

@@ -377,8 +377,8 @@ Partial Public Class mdleDataAccess
             Return 0
         End If
 ' Reached on abort or on an exception. A new column is removed from the table and disposed; an
-' in-place run puts the column's values back. -1 is returned. Finished has already been raised
-' before the jump, so it is not raised again here.
+' in-place run rejects the table's pending changes, which puts the column's values back. -1 is
+' returned. Finished has already been raised before the jump, so it is not raised again here.
 Finished:
         If addAsNewColumn Then
             dt.Columns.Remove(addedColumn)

@@ -148,6 +148,7 @@ Public Shared Function addRandomizeRowsTable(Optional ByVal datasetName As Strin
         End If
     Next
     destinationTable.Columns.Remove(sortColumn)
+    destinationTable.AcceptChanges()
     masterDataset.Tables.Add(destinationTable)
     If raiseEvents Then RaiseEvent Finished()
     If setChosenDatasourceName Then
@@ -213,7 +214,7 @@ Public Shared Function addSampleTable(ByVal sampleEvery As Int32, Optional ByVal
         mdleErrorHandling.logError(ex.ToString)
         GoTo Cleanup
     End Try
-    Dim myRow
+    Dim myRow As Object()
     Dim percent As Int32
 
     If raiseEvents Then RaiseEvent StartProcessing()
@@ -241,6 +242,7 @@ Public Shared Function addSampleTable(ByVal sampleEvery As Int32, Optional ByVal
         mdleErrorHandling.logError(ex.ToString)
         GoTo Cleanup
     End Try
+    destinationTable.AcceptChanges()
     If raiseEvents Then RaiseEvent Finished()
     If setChosenDatasourceName Then
         chosenDatasourceName = newDatasetName
@@ -424,6 +426,7 @@ Public Shared Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optio
     ' The original column is removed only after every row is filled, so Cleanup needs to remove
     ' just the added columns.
     sourceTable.Columns.Remove(colName)
+    sourceTable.AcceptChanges()
     File.Delete(tempFileN)
     If raiseEvents Then RaiseEvent Finished()
     Dim NSTable As DataTable = _

@@ -550,7 +550,7 @@ Partial Public Class mdleDataAccess
         Return 0
     End Function
     ''' <summary>
-    ''' Returns either an Object array or the Integer -1, so callers must check the type before
+    ''' Returns either an Object array or Nothing, so callers must check the type before
     ''' indexing.
     ''' </summary>
     Public Overloads Shared Function getColumnData(ByVal columnIndex As Integer, _
