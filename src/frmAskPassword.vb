@@ -24,14 +24,15 @@ Public Class frmAskPassword
     Private Sub cmdOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOk.Click
         ' Copied only on OK; Cancel leaves the previous value, initially empty.
         password = txtPwd.Text
-        Me.DialogResult = DialogResult.OK
+        ' Set before DialogResult, which may close the dialog at once.
         closeForm = True
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-        Me.DialogResult = DialogResult.Cancel
         closeForm = True
+        Me.DialogResult = DialogResult.Cancel
         Me.Close()
     End Sub
 

@@ -1,8 +1,12 @@
+Imports System.Reflection
+
+''' <summary>
+''' The main window's jobs, tried through its menus as a user does.
+''' </summary>
 Public Class ProgramTests
     <Fact>
     Public Sub StartsWithEmptyGridAndLibrary()
         Using p As New RunningProgram
-            Console.Error.WriteLine("MSG:" & String.Join("|", p.Messages) & " T:" & p.Main.Text & " lib:" & (p.Main.fLibrary Is Nothing))
             Assert.True(p.Main.fShowData.gridEmpty)
             Assert.False(p.Main.fLibrary.cmd0.Enabled)
             Assert.False(p.Main.btnBuildNN.Enabled)
@@ -11,10 +15,17 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
-    Public Sub ImportedCsvShowsInGridDatasetListAndLibrary()
+    Public Sub CsvFileIsPreviewedThenShownInGridDatasetListAndLibrary()
         Using p As New RunningProgram
-            p.ImportCsv(p.WriteCsv("sales.csv"))
+            p.FileToChoose = p.WriteCsv("sales.csv")
+            p.Main.mnuOpenDataFile.PerformClick()
+            Dim preview As frmTextFileFormatting = p.Main.fTxtFormat
+            Assert.Equal("Numeric", preview.grdfJimmy(1, 1))
+            Assert.Equal("Symbolic", preview.grdfJimmy(1, 3))
+            Assert.True(preview.cbComma.Checked)
+            Assert.True(preview.cbFirstRowFieldNames.Checked)
 
+            preview.cmdOK.PerformClick()
             Dim grid = p.Main.fShowData.grdfMasterGrid
             Assert.Same(masterDataset.Tables("sales_Parent"), grid.DataSource)
             Assert.Equal("Qty", grid.Cols(2).Caption)
@@ -23,6 +34,211 @@ Public Class ProgramTests
             Assert.Equal("sales_Parent", p.Main.fLibrary.cmd0.Text)
             Assert.True(p.Main.btnBuildNN.Enabled)
             Assert.Empty(p.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SecondFileReplacesTheMasterUnlessMultipleFilesAreAllowed()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("a.csv"))
+            p.Answer = DialogResult.Yes
+            p.ImportCsv(p.WriteCsv("b.csv"))
+            Assert.StartsWith("Importing a new data file will clear the master database (a_Parent)", p.Messages.Single())
+            Assert.Equal(-1, masterDataset.Tables.IndexOf("a_Parent"))
+
+            p.Main.allowMultipleDataFiles = True
+            p.ImportCsv(p.WriteCsv("c.csv"))
+            Assert.Single(p.Messages)
+            Assert.Equal(2, masterDataset.Tables("NSDatasetsInfo").Rows.Count)
+            Assert.Equal("c_Parent", p.Main.fLibrary.cmd1.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AccessTableAndExcelSheetAreChosenFromTheirLists()
+        Using p As New RunningProgram
+            p.Main.allowMultipleDataFiles = True
+            p.FileToChoose = CopyOfData("two_tables.mdb")
+            p.Main.mnuOpenDataFile.PerformClick()
+            Assert.Equal(New Object() {"Sales", "Staff"}, p.Main.fChoose.cbSelect.Items.Cast(Of Object)().ToArray())
+            p.Main.fChoose.cbSelect.Text = "Staff"
+            p.Main.fChoose.cmdOK.PerformClick()
+            Assert.Same(masterDataset.Tables("Staff"), p.Main.fShowData.grdfMasterGrid.DataSource)
+
+            p.FileToChoose = CopyOfData("two_sheets.xls")
+            p.Main.mnuOpenDataFile.PerformClick()
+            Assert.Equal("Choose the worksheet from which data is to be imported:", p.Main.fChoose.Label1.Text)
+            p.Main.fChoose.cbSelect.Text = "Prices"
+            p.Main.fChoose.cmdOK.PerformClick()
+            Assert.Same(masterDataset.Tables("Prices"), p.Main.fShowData.grdfMasterGrid.DataSource)
+            Assert.Empty(p.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PasswordDatabaseAsksForItsPassword()
+        Using p As New RunningProgram
+            p.Password = "secret"
+            p.FileToChoose = CopyOfData("password.mdb")
+            p.Main.mnuOpenDataFile.PerformClick()
+            Assert.NotNull(p.Main.fAskPwd)
+            p.Main.fChoose.cbSelect.Text = "Readings"
+            p.Main.fChoose.cmdOK.PerformClick()
+            Assert.Equal(2, masterDataset.Tables("Readings").Rows.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub LibraryButtonsSwitchTheShownDataset()
+        Using p As New RunningProgram
+            p.Main.allowMultipleDataFiles = True
+            p.ImportCsv(p.WriteCsv("a.csv"))
+            p.ImportCsv(p.WriteCsv("b.csv"))
+            p.Main.fLibrary.cmd0.PerformClick()
+            Assert.Equal("a_Parent", chosenDatasourceName)
+            Assert.Same(masterDataset.Tables("a_Parent"), p.Main.fShowData.grdfMasterGrid.DataSource)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TagViewShowsCappedRowsAndKeepsATagChange()
+        Using p As New RunningProgram
+            Dim f As String = Path.Combine(TempDir(), "long.csv")
+            File.WriteAllText(f, "A,B" & vbLf & String.Join(vbLf, Enumerable.Range(1, 150).Select(Function(i) i & "," & i * 2)) & vbLf)
+            p.ImportCsv(f)
+            Dim grid = p.Main.fShowData.grdfMasterGrid
+            p.Main.mnuShowTags.PerformClick()
+            Assert.Null(grid.DataSource)
+            Assert.Equal("input", grid(1, 2))
+            Assert.Equal(102, grid.Rows.Count)
+            p.Main.mnuGridSettoAll.PerformClick()
+            Assert.Equal(152, grid.Rows.Count)
+
+            grid.Select(New C1.Win.C1FlexGrid.CellRange With {.r1 = 1, .c1 = 2, .r2 = 1, .c2 = 2}, False)
+            GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {EventArgs.Empty})
+            Dim tag As ComboBox = p.Main.fShowData.cmbInputOrDesired
+            Assert.True(tag.Visible)
+            tag.SelectedItem = "Desired"
+            GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(tag, {EventArgs.Empty})
+            Assert.Equal("Desired", masterDataset.Tables("NSDatasetsColDef").Select("colName='B'")(0)("colType"))
+            Assert.False(p.Main.projIsSaved)
+
+            p.Main.mnuShowTags.PerformClick()
+            Assert.Same(masterDataset.Tables("long_Parent"), grid.DataSource)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DatasetAndProjectAreSavedClosedAndOpenedAgain()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            Dim saved As String = Path.Combine(TempDir(), "saved.csv")
+            p.FileToChoose = saved
+            p.Main.mnuSaveDatasetAs.PerformClick()
+            Assert.Equal(5, File.ReadAllLines(saved).Length)
+
+            Dim project As String = Path.Combine(TempDir(), "proj.xml")
+            p.FileToChoose = project
+            p.Main.mnuSaveProject.PerformClick()
+            Assert.True(File.Exists(project))
+            Assert.Equal("CaldeNex Data Manager - [proj]", p.Main.Text)
+
+            p.Main.mnuCloseProject.PerformClick()
+            Assert.True(p.Main.fShowData.gridEmpty)
+            Assert.Equal(-1, masterDataset.Tables.IndexOf("sales_Parent"))
+
+            p.FileToChoose = project
+            p.Main.mnuOpenProject.PerformClick()
+            Assert.Equal(4, CType(p.Main.fShowData.grdfMasterGrid.DataSource, DataTable).Rows.Count)
+            Assert.Equal("sales_Parent", p.Main.fShowData.cmbDatasets.Text)
+            Assert.Empty(p.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveAllAsksForEachUnsavedDatasetThenSavesTheProject()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            p.Main.mnuSaveAll.PerformClick()
+            Dim dialog As frmSaveAll = Application.OpenForms.OfType(Of frmSaveAll)().Single()
+            Assert.Contains("sales_Parent  Not Saved", dialog.lblSaveText.Text)
+
+            Dim dataset As String = Path.Combine(TempDir(), "all.csv")
+            Dim project As String = Path.Combine(TempDir(), "all.xml")
+            p.FileToChoose = dataset
+            AddHandler p.Main.SaveFileDialog1.FileOk, Sub() p.FileToChoose = project
+            dialog.cmdOK.PerformClick()
+            Assert.True(File.Exists(dataset))
+            Assert.True(File.Exists(project))
+            Assert.True(CBool(masterDataset.Tables("NSDatasetsInfo").Rows(0)("saved")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UnsavedChangesArePromptedForOnNewProjectAndExit()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            p.Main.mnuNewProject.PerformClick()
+            Assert.Equal("Do you want to save the changes you made to Data Project 1?", p.Messages.Single())
+            Assert.True(p.Main.fShowData.gridEmpty)
+
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            p.Main.mnuExit.PerformClick()
+            Assert.Equal(2, p.Messages.Count)
+            Assert.True(p.Main.IsDisposed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PlotSettingsPlotColumnsAndStreamToTheLastRow()
+        Using p As New RunningProgram
+            Dim f As String = Path.Combine(TempDir(), "long.csv")
+            File.WriteAllText(f, "A,B" & vbLf & String.Join(vbLf, Enumerable.Range(1, 80).Select(Function(i) i & "," & i * 2)) & vbLf)
+            p.ImportCsv(f)
+            p.Main.mnuPlotSettings.PerformClick()
+            Dim plot As frmSetupPlot = p.Main.fSetupPlot
+            plot.lbColumns.SetSelected(1, True)
+            plot.cmdShowPlot.PerformClick()
+            Dim series = p.Main.fShowData.crtMaster.ChartGroups(0).ChartData.SeriesList
+            Assert.Equal(2, series.items.Count)
+            Assert.Equal(50, p.Main.fShowData.plotMaxX)
+
+            p.Main.fShowData.sleeptime = 0
+            plot.cmdStartStreaming.PerformClick()
+            Assert.Equal(80, p.Main.fShowData.plotMaxX)
+            Assert.Equal(31, p.Main.fShowData.plotMinX)
+            Assert.NotNull(p.Main.fStream)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AdminPanelAppearsAfterAKeyPressOnceDataIsLoaded()
+        Using p As New RunningProgram
+            Dim keyPress As MethodInfo = GetType(Form).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
+            keyPress.Invoke(p.Main, {New KeyPressEventArgs("a"c)})
+            Assert.False(p.Main.mnuAdmin.Visible)
+
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            keyPress.Invoke(p.Main, {New KeyPressEventArgs("a"c)})
+            Assert.True(p.Main.mnuAdmin.Visible)
+            p.Main.mnuAdmin.PerformClick()
+            Assert.Same(masterDataset.Tables("NSDatasetsInfo"), p.Main.fAdmin.grdfAdmin.DataSource)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpShowsAboutBoxAndOpensTheShippedHelpFile()
+        Using p As New RunningProgram
+            p.Main.mnuAboutDM.PerformClick()
+            Assert.True(p.Main.fSplashScreen.Visible)
+            p.Main.fSplashScreen.cmdOK.PerformClick()
+            Assert.True(p.Main.fSplashScreen.IsDisposed)
+
+            ' The help file lies beside the program, and the system's opener is handed it; the
+            ' opener itself may refuse here, with no desktop to open it in.
+            Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(RunningProgram.ExePath), "DataManager.chm")))
+            Dim refused As Exception = Record.Exception(Sub() p.Main.mnuHelpDoc.PerformClick())
+            If refused IsNot Nothing Then Assert.Contains("Process.Start", refused.StackTrace)
         End Using
     End Sub
 End Class

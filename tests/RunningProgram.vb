@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' The program started as a user starts it, for the tests of its forms: frmProject shown, its
@@ -21,7 +22,18 @@ Public Class RunningProgram
     Public Password As String = ""
     Private WithEvents watcher As New Timer With {.Interval = 20}
 
+    ''' <summary>
+    ''' The program finds its help file and Neural Builder from its own path, which is the
+    ''' runtime's first command-line argument: the test host's, unless it is set.
+    ''' </summary>
+    <DllImport("__Internal")>
+    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv() As String) As Integer
+    End Function
+
+    Public Shared ReadOnly ExePath As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../build/Wizards/DataManager/DataManager.exe"))
+
     Public Sub New()
+        mono_runtime_set_main_args(1, {ExePath})
         masterDataset.Tables.Clear()
         chosenDatasourceName = ""
         passwordFromUser = ""
