@@ -1140,7 +1140,7 @@ Public Class frmSetupDatasets
             ' "D:\NS\Wizards\", and the result is "D:\NS\Wizards\NeuralBuilder\NeuralBuilder.exe".
             ind = InStr(param.Replace("/"c, "\"c), "DataManager\DataManager.exe", CompareMethod.Text)
             If ind <> 0 Then
-                neuralBuilderPath = IO.Path.Combine(param.Substring(0, ind - 1), "NeuralBuilder\NeuralBuilder.exe")
+                neuralBuilderPath = IO.Path.Combine(param.Substring(0, ind - 1), "NeuralBuilder", "NeuralBuilder.exe")
             Else
                 ' Used when the executable path does not contain the DataManager folder and file
                 ' name.

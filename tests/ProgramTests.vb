@@ -17,7 +17,7 @@ Public Class ProgramTests
     <Fact>
     Public Sub CsvFileIsPreviewedThenShownInGridDatasetListAndLibrary()
         Using p As New RunningProgram
-            p.FileToChoose = p.WriteCsv("sales.csv")
+            p.Files.Enqueue(p.WriteCsv("sales.csv"))
             p.Main.mnuOpenDataFile.PerformClick()
             Dim preview As frmTextFileFormatting = p.Main.fTxtFormat
             Assert.Equal("Numeric", preview.grdfJimmy(1, 1))
@@ -58,14 +58,14 @@ Public Class ProgramTests
     Public Sub AccessTableAndExcelSheetAreChosenFromTheirLists()
         Using p As New RunningProgram
             p.Main.allowMultipleDataFiles = True
-            p.FileToChoose = CopyOfData("two_tables.mdb")
+            p.Files.Enqueue(CopyOfData("two_tables.mdb"))
             p.Main.mnuOpenDataFile.PerformClick()
             Assert.Equal(New Object() {"Sales", "Staff"}, p.Main.fChoose.cbSelect.Items.Cast(Of Object)().ToArray())
             p.Main.fChoose.cbSelect.Text = "Staff"
             p.Main.fChoose.cmdOK.PerformClick()
             Assert.Same(masterDataset.Tables("Staff"), p.Main.fShowData.grdfMasterGrid.DataSource)
 
-            p.FileToChoose = CopyOfData("two_sheets.xls")
+            p.Files.Enqueue(CopyOfData("two_sheets.xls"))
             p.Main.mnuOpenDataFile.PerformClick()
             Assert.Equal("Choose the worksheet from which data is to be imported:", p.Main.fChoose.Label1.Text)
             p.Main.fChoose.cbSelect.Text = "Prices"
@@ -79,7 +79,7 @@ Public Class ProgramTests
     Public Sub PasswordDatabaseAsksForItsPassword()
         Using p As New RunningProgram
             p.Password = "secret"
-            p.FileToChoose = CopyOfData("password.mdb")
+            p.Files.Enqueue(CopyOfData("password.mdb"))
             p.Main.mnuOpenDataFile.PerformClick()
             Assert.NotNull(p.Main.fAskPwd)
             p.Main.fChoose.cbSelect.Text = "Readings"
@@ -133,12 +133,12 @@ Public Class ProgramTests
         Using p As New RunningProgram
             p.ImportCsv(p.WriteCsv("sales.csv"))
             Dim saved As String = Path.Combine(TempDir(), "saved.csv")
-            p.FileToChoose = saved
+            p.Files.Enqueue(saved)
             p.Main.mnuSaveDatasetAs.PerformClick()
             Assert.Equal(5, File.ReadAllLines(saved).Length)
 
             Dim project As String = Path.Combine(TempDir(), "proj.xml")
-            p.FileToChoose = project
+            p.Files.Enqueue(project)
             p.Main.mnuSaveProject.PerformClick()
             Assert.True(File.Exists(project))
             Assert.Equal("CaldeNex Data Manager - [proj]", p.Main.Text)
@@ -147,7 +147,7 @@ Public Class ProgramTests
             Assert.True(p.Main.fShowData.gridEmpty)
             Assert.Equal(-1, masterDataset.Tables.IndexOf("sales_Parent"))
 
-            p.FileToChoose = project
+            p.Files.Enqueue(project)
             p.Main.mnuOpenProject.PerformClick()
             Assert.Equal(4, CType(p.Main.fShowData.grdfMasterGrid.DataSource, DataTable).Rows.Count)
             Assert.Equal("sales_Parent", p.Main.fShowData.cmbDatasets.Text)
@@ -165,8 +165,8 @@ Public Class ProgramTests
 
             Dim dataset As String = Path.Combine(TempDir(), "all.csv")
             Dim project As String = Path.Combine(TempDir(), "all.xml")
-            p.FileToChoose = dataset
-            AddHandler p.Main.SaveFileDialog1.FileOk, Sub() p.FileToChoose = project
+            p.Files.Enqueue(dataset)
+            p.Files.Enqueue(project)
             dialog.cmdOK.PerformClick()
             Assert.True(File.Exists(dataset))
             Assert.True(File.Exists(project))

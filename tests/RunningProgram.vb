@@ -16,9 +16,9 @@ Public Class RunningProgram
     ''' </summary>
     Public Answer As DialogResult = DialogResult.No
     ''' <summary>
-    ''' The file chosen in the next file dialog; Nothing cancels it.
+    ''' The files chosen in the next file dialogs, in turn; a dialog finding none is cancelled.
     ''' </summary>
-    Public FileToChoose As String
+    Public ReadOnly Files As New Queue(Of String)
     Public Password As String = ""
     Private WithEvents watcher As New Timer With {.Interval = 20}
 
@@ -51,7 +51,7 @@ Public Class RunningProgram
     ''' File > Open Data File on a CSV file, then OK in the formatting preview.
     ''' </summary>
     Public Sub ImportCsv(ByVal file As String)
-        FileToChoose = file
+        Files.Enqueue(file)
         Main.openDataFile()
         Main.fTxtFormat.cmdOK.PerformClick()
     End Sub
@@ -78,11 +78,10 @@ Public Class RunningProgram
                 For Each d As FileDialog In New FileDialog() {Main.OpenFileDialog1, Main.SaveFileDialog1}
                     Dim name As ComboBox = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), ComboBox)
                     If name.FindForm() Is f Then
-                        If FileToChoose Is Nothing Then
+                        If Files.Count = 0 Then
                             f.DialogResult = DialogResult.Cancel
                         Else
-                            name.Text = FileToChoose
-                            FileToChoose = Nothing
+                            name.Text = Files.Dequeue()
                             CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), Button).PerformClick()
                         End If
                     End If
