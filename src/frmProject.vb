@@ -1327,6 +1327,7 @@ Public Class frmProject
         End If
 
         'if the grid is empty then none of the option under this menu are visible.
+        mnuShowTags.Visible = Not fShowData.gridEmpty
         If fShowData.gridEmpty = True Then
             mnuGridSetto100.Visible = False
             mnuGridSettoAll.Visible = False

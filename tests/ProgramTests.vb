@@ -107,6 +107,8 @@ Public Class ProgramTests
             File.WriteAllText(f, "A,B" & vbLf & String.Join(vbLf, Enumerable.Range(1, 150).Select(Function(i) i & "," & i * 2)) & vbLf)
             p.ImportCsv(f)
             Dim grid = p.Main.fShowData.grdfMasterGrid
+            GetType(MenuItem).GetMethod("OnPopup", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.Main.mnuDataGrid, {EventArgs.Empty})
+            Assert.True(p.Main.mnuShowTags.Visible)
             p.Main.mnuShowTags.PerformClick()
             Assert.Null(grid.DataSource)
             Assert.Equal("input", grid(1, 2))
