@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports System.Runtime.InteropServices
 
 ''' <summary>
 ''' The program started as a user starts it, for the tests of its forms: frmProject shown, its
@@ -15,13 +16,24 @@ Public Class RunningProgram
     ''' </summary>
     Public Answer As DialogResult = DialogResult.No
     ''' <summary>
-    ''' The file chosen in the next file dialog; Nothing cancels it.
+    ''' The files chosen in the next file dialogs, in turn; a dialog finding none is cancelled.
     ''' </summary>
-    Public FileToChoose As String
+    Public ReadOnly Files As New Queue(Of String)
     Public Password As String = ""
     Private WithEvents watcher As New Timer With {.Interval = 20}
 
+    ''' <summary>
+    ''' The program finds its help file and Neural Builder from its own path, which is the
+    ''' runtime's first command-line argument: the test host's, unless it is set.
+    ''' </summary>
+    <DllImport("__Internal")>
+    Private Shared Function mono_runtime_set_main_args(ByVal argc As Integer, ByVal argv() As String) As Integer
+    End Function
+
+    Public Shared ReadOnly ExePath As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../build/Wizards/DataManager/DataManager.exe"))
+
     Public Sub New()
+        mono_runtime_set_main_args(1, {ExePath})
         masterDataset.Tables.Clear()
         chosenDatasourceName = ""
         passwordFromUser = ""
@@ -39,7 +51,7 @@ Public Class RunningProgram
     ''' File > Open Data File on a CSV file, then OK in the formatting preview.
     ''' </summary>
     Public Sub ImportCsv(ByVal file As String)
-        FileToChoose = file
+        Files.Enqueue(file)
         Main.openDataFile()
         Main.fTxtFormat.cmdOK.PerformClick()
     End Sub
@@ -66,11 +78,10 @@ Public Class RunningProgram
                 For Each d As FileDialog In New FileDialog() {Main.OpenFileDialog1, Main.SaveFileDialog1}
                     Dim name As ComboBox = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), ComboBox)
                     If name.FindForm() Is f Then
-                        If FileToChoose Is Nothing Then
+                        If Files.Count = 0 Then
                             f.DialogResult = DialogResult.Cancel
                         Else
-                            name.Text = FileToChoose
-                            FileToChoose = Nothing
+                            name.Text = Files.Dequeue()
                             CType(GetType(FileDialog).GetField("openSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), Button).PerformClick()
                         End If
                     End If
