@@ -71,7 +71,6 @@ Partial Class frmRenameDataset
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Rename Dataset"
-        Me.TopMost = True
         Me.ResumeLayout(False)
 
     End Sub

@@ -93,7 +93,6 @@ Partial Class frmSampleOptions
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "Sample Dataset"
-        Me.TopMost = True
         Me.ResumeLayout(False)
 
     End Sub

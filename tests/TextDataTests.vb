@@ -33,6 +33,16 @@ Public Class TextDataTests
     End Sub
 
     <Fact>
+    Public Sub ImportDialogRefusesAFileWithNoDelimiterFound()
+        NewProject()
+        Dim f As String = Path.Combine(TempDir(), "one.csv")
+        File.WriteAllText(f, "A" & vbLf & "1" & vbLf & "2" & vbLf)
+
+        Assert.Equal(-1, convertTextFileToDataSet(f, New Char() {","c}, True, 0, 20, -1, False, False, "tempDS", False, False, True, True))
+        Assert.Equal("Data file is either inconsistently delimited or has no data", mdleErrorHandling.lastError)
+    End Sub
+
+    <Fact>
     Public Sub ImportTakesNumericFirstRowAsData()
         NewProject()
         Dim f As String = Path.Combine(TempDir(), "nums.csv")
