@@ -312,8 +312,8 @@ Public Class frmProject
                 End If
         End Select
 
-        chooseDataSource = i
 200:
+        chooseDataSource = i
     End Function
 
     Public Shared Function populateMasterGrid(ByRef dataForm As frmShowData, ByVal datasourceName As String, Optional ByVal bindToDatasource As Boolean = True, Optional ByVal rowsToFill As Integer = 0) As Integer
@@ -897,7 +897,10 @@ Public Class frmProject
             dbExt = System.IO.Path.GetExtension(chosenDatasourceName).ToLower
             If dbExt = ".mdb" OrElse dbExt = ".xls" Then
                 'show the choose Data frame
-                chooseDataSource(System.IO.Path.GetExtension(chosenDatasourceName).ToLower, OpenFileDialog1.FileName)
+                If chooseDataSource(System.IO.Path.GetExtension(chosenDatasourceName).ToLower, OpenFileDialog1.FileName) <> 0 Then
+                    fWait.Hide()
+                    Exit Sub
+                End If
                 If fChoose Is Nothing Then
                     fChoose = New frmChooseDatasource()
                 ElseIf fChoose.IsDisposed() = True Then
@@ -1029,6 +1032,8 @@ Public Class frmProject
         'get the information to open the dataset table. 
         If i <> 0 Then
             MsgBox(lastError, 16, messageBoxTitle)
+            fWait.Hide()
+            closeProject()
         Else
             fWait.Hide()
             projIsSaved = True

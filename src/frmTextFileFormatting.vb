@@ -114,11 +114,6 @@ Public Class frmTextFileFormatting
       ' set up dataset label
       txtDatasetLabel.Text = suggestTableName(System.IO.Path.GetFileNameWithoutExtension(filelocation) & "_Parent")
 
-      ' If this value differs from the current one, ValueChanged fires here and reparses the file
-      ' during setup.
-      nudLinesToSkip.Value = numRowsToSkip
-      cbFirstRowFieldNames.Checked = suc
-
       ' First set up initial state of Delimiters
       cbComma.Checked = False
       cbSemicolon.Checked = False
@@ -140,6 +135,10 @@ Public Class frmTextFileFormatting
                cbSemicolon.Checked = True
          End Select
       Next
+      cbFirstRowFieldNames.Checked = suc
+      ' If this value differs from the current one, ValueChanged fires here and reparses the file
+      ' during setup, with the delimiters and header flag the boxes above now show.
+      nudLinesToSkip.Value = numRowsToSkip
 
       '--------------------------------------------
       ' Create the combobox for symbolic or numeric
@@ -250,7 +249,7 @@ Public Class frmTextFileFormatting
    Public Function updateDelimiters() As Integer
 
       Dim i As Integer = 0
-      ReDim delimiter(0)
+      ReDim delimiter(-1)
 
       If cbComma.Checked Then
          ReDim Preserve delimiter(i)
@@ -380,11 +379,11 @@ Public Class frmTextFileFormatting
 
          ' final check: never used delimiters should be the one st in the first table
          Dim tempDT As DataTable = masterDataset.Tables(tempDSName)
-         Dim stringarray1() As String = New String() {"DatasetName", "IsMaster", "DBLocation", "numColumns", "saved"}
+         Dim stringarray1() As String = New String() {"DatasetName", "IsMaster", "DBLocation", "numColumns", "saved", "columnNamesArePresent", "numRowsToSkip"}
          ' objectarray holds the values for the names in stringarray1, position by position, and
          ' both grow together in the loop. With comma and tab this adds delimiter1 = "," and
          ' delimiter2 = tab.
-         Dim objectarray() As Object = New Object() {tempDSName, setAsMaster, filelocation, tempDT.Columns.Count, Boolean.Parse("True")}
+         Dim objectarray() As Object = New Object() {tempDSName, setAsMaster, filelocation, tempDT.Columns.Count, Boolean.Parse("True"), cbFirstRowFieldNames.Checked, CInt(nudLinesToSkip.Value)}
          For i = 0 To delimiter.Length - 1
             ReDim Preserve stringarray1(stringarray1.Length)
             stringarray1(stringarray1.Length - 1) = "delimiter" & CStr(i + 1)

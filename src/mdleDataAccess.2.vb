@@ -246,7 +246,7 @@ Partial Public Class mdleDataAccess
                             End If
                         End If
                     End If
-                    If convertTextFileToDataSet(dataFileName, colDelimiters, numRowsFoundSet, numRowsToSkip, numRowsFound, numDataRows, isMaster, specificPrecisionSet, dataSheetName, stripOutSpaces, True, False, False) <> 0 Then Return -1
+                    If convertTextFileToDataSet(dataFileName, colDelimiters, colHeadersPresent, numRowsToSkip, numRowsFound, numDataRows, isMaster, specificPrecisionSet, dataSheetName, stripOutSpaces, True, False, False) <> 0 Then Return -1
                 End If
         End Select
         Return 0
@@ -503,8 +503,8 @@ Partial Public Class mdleDataAccess
 
         ' params holds column names of the project info table, and params2 holds the matching
         ' values at the same index.
-        params = New String() {"DatasetName", "DBLocation", "numColumns", "numRows", "delimiter1", "precision", "columnNamesArePresent", "saved"}
-        params2 = New Object() {datasetTableName, filepath, colNamesToInsert.Length, dt2.Rows.Count, ",", numberOfPrecisionDigits, Boolean.Parse("True"), Boolean.Parse("True")}
+        params = New String() {"DatasetName", "DBLocation", "numColumns", "numRows", "delimiter1", "precision", "columnNamesArePresent", "numRowsToSkip", "saved"}
+        params2 = New Object() {datasetTableName, filepath, colNamesToInsert.Length, dt2.Rows.Count, ",", numberOfPrecisionDigits, Boolean.Parse("True"), 0, Boolean.Parse("True")}
 
         'update the projectinfo table
         If updateProjectInfoTable(params2, params, False) Then
@@ -618,9 +618,9 @@ Partial Public Class mdleDataAccess
         Dim params() As String
         Dim params2() As Object
 
-        params = New String() {"DatasetName", "DBLocation", "numColumns", "numRows", "delimiter1", "columnNamesArePresent", "saved"}
-        ' numRows counts data rows only; the header line is not included.
-        params2 = New Object() {datasetTableName, filepath, dt.Columns.Count, dt.Rows.Count, delim, Boolean.Parse("True"), Boolean.Parse("True")}
+        params = New String() {"DatasetName", "DBLocation", "numColumns", "numRows", "delimiter1", "columnNamesArePresent", "numRowsToSkip", "saved"}
+        ' numRows counts data rows only; the header line is not included, and no line is skipped.
+        params2 = New Object() {datasetTableName, filepath, dt.Columns.Count, dt.Rows.Count, delim, Boolean.Parse("True"), 0, Boolean.Parse("True")}
 
         'update the projectinfo table
         If updateProjectInfoTable(params2, params, False) Then

@@ -121,7 +121,7 @@ Partial Public Class mdleDataAccess
 
     ''' <summary>
     ''' Statistics for one column of tableName, by default the chosen datasource. Variance is the
-    ''' population form, dividing by the row count. An unlisted type returns 0.
+    ''' population form, dividing by the count of cells that hold numbers. An unlisted type returns 0.
     ''' </summary>
     Public Shared Function getColumnStats(ByVal columnIndex As Integer, _
                                     ByVal type As NS_COLSTATS, Optional ByVal tableName As String = "") As Object
@@ -134,6 +134,7 @@ Partial Public Class mdleDataAccess
         Dim stdDev As Double
         Dim retVal As Double
         Dim tempValue As Double
+        Dim numValues As Integer
         Dim col As DataColumn
         Dim tempType As System.Type
         Dim singleType As System.Type
@@ -156,36 +157,37 @@ Partial Public Class mdleDataAccess
         sum = 0
         tempValue = 0
 
-        ' A cell that fails conversion is left out of the sum. tempValue then still holds the
-        ' previous row's value, which is what gets compared for min and max. The mean still
-        ' divides by the full row count.
+        ' A cell that fails conversion is left out of the sum and the count. tempValue then still
+        ' holds the previous row's value, which is what gets compared for min and max. The mean
+        ' divides by the count of cells that hold numbers.
         For i = 0 To dt.Rows.Count - 1
             Try
                 tempValue = dt.Rows(i).Item(columnIndex)
                 sum = sum + tempValue
+                numValues += 1
             Catch ex As Exception
 
             End Try
             If tempValue < min Then min = tempValue
             If tempValue > max Then max = tempValue
         Next
-        ' With no rows this is 0 / 0, giving NaN rather than an exception.
-        mean = sum / dt.Rows.Count
+        ' With no numbers this is 0 / 0, giving NaN rather than an exception.
+        mean = sum / numValues
         variance = 0
 
         If type = NS_COLSTATS.Variance Or type = NS_COLSTATS.StandardDeviation Then
             For i = 0 To dt.Rows.Count - 1
                 Try
                     tempValue = dt.Rows(i).Item(columnIndex)
+                    variance += (tempValue - mean) ^ 2
                 Catch ex As Exception
 
                 End Try
-                variance += (tempValue - mean) ^ 2
             Next
 
             ' Values 2, 4, 6 give mean 4, variance 8/3, about 2.667, and standard deviation about
             ' 1.633.
-            variance = variance / dt.Rows.Count
+            variance = variance / numValues
             stdDev = Math.Sqrt(variance)
         End If
 

@@ -445,6 +445,13 @@ Partial Public Class mdleDataAccess
             End If
         End If
 
+        ' A file with no lines gives an empty table, which the callers report as holding no data.
+        If numrows = 0 Then
+            newStreamReader.Close()
+            If masterDataset.Tables.IndexOf(datasetName) = -1 Then masterDataset.Tables.Add(datasetName)
+            Return 0
+        End If
+
         ' The first non-empty row counts as data rather than a header when, after "-", "." and ","
         ' are removed, it is numeric. For example, "1.5,-2,3" becomes "1523", so fieldNamesExist
         ' is set to False. This is ByRef, so the caller sees the change. Only commas are stripped,

@@ -21,9 +21,9 @@ Public Class CleanDataTests
             ImportText(p, "b", "Size,Price|10,30|20,40|")
             p.Main.fCleanData.cmdOK.PerformClick()
 
-            ' The mean counts the blank row: (1 + 5) / 3.
-            Assert.Equal(New Object() {1.0, 2.0, 5.0}, Values("a_Parent", "Price"))
-            Assert.Equal("2", p.Main.fShowData.grdfMasterGrid(2, 1).ToString())
+            ' The mean leaves the blank row out: (1 + 5) / 2.
+            Assert.Equal(New Object() {1.0, 3.0, 5.0}, Values("a_Parent", "Price"))
+            Assert.Equal("3", p.Main.fShowData.grdfMasterGrid(2, 1).ToString())
             Assert.Empty(p.Messages)
         End Using
     End Sub

@@ -90,6 +90,17 @@ Public Class GridToolTests
     End Sub
 
     <Fact>
+    Public Sub SummaryStatisticsLeaveBlankCellsOut()
+        Using p As New RunningProgram
+            ImportText(p, "gaps", "V,W|1,7|,8|5,9|")
+            SelectColumns(p, 1)
+            p.Main.fShowData.mnuSummaryStats.PerformClick()
+            Dim g = p.Main.fSummaryStats.grdfSummary
+            Assert.Equal({"3.00000", "2.00000", "4.00000"}, {g(4, 2), g(5, 2), g(6, 2)})
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DatasetSummaryShowsTheDatasetInfo()
         Using p As New RunningProgram
             p.ImportCsv(p.WriteCsv("sales.csv"))

@@ -89,6 +89,18 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub WrongPasswordEndsTheImportBeforeTheTableList()
+        Using p As New RunningProgram
+            p.Password = "wrong"
+            p.Files.Enqueue(CopyOfData("password.mdb"))
+            p.Main.mnuOpenDataFile.PerformClick()
+            Assert.Single(p.Messages)
+            Assert.Null(p.Main.fChoose)
+            Assert.False(p.Main.fWait.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LibraryButtonsSwitchTheShownDataset()
         Using p As New RunningProgram
             p.Main.allowMultipleDataFiles = True
@@ -154,6 +166,34 @@ Public Class ProgramTests
             Assert.Equal(4, CType(p.Main.fShowData.grdfMasterGrid.DataSource, DataTable).Rows.Count)
             Assert.Equal("sales_Parent", p.Main.fShowData.cmbDatasets.Text)
             Assert.Empty(p.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FileThatIsNotAProjectLeavesAnEmptyUsableProject()
+        Using p As New RunningProgram
+            Dim bad As String = Path.Combine(TempDir(), "notes.xml")
+            File.WriteAllText(bad, "shopping list")
+            p.Files.Enqueue(bad)
+            p.Main.mnuOpenProject.PerformClick()
+            Assert.Single(p.Messages)
+            Assert.False(p.Main.fWait.Visible)
+            Assert.Equal({"Data Project 1", ""}, {p.Main.projName, p.Main.projLocation})
+
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            Assert.Same(masterDataset.Tables("sales_Parent"), p.Main.fShowData.grdfMasterGrid.DataSource)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShippedSettingsAreReadBothWays()
+        Using p As New RunningProgram
+            Dim shipped As String = File.ReadAllText(Path.Combine(Path.GetDirectoryName(RunningProgram.ExePath), "dmconfig.txt"))
+            Dim flipped As String = Path.Combine(TempDir(), "dmconfig.txt")
+            File.WriteAllText(flipped, shipped.Replace("true", "x").Replace("false", "true").Replace("x", "false").Replace("delim=,", "delim=t"))
+            Assert.Equal(0, p.Main.readConfigFile(flipped))
+            Assert.Equal({True, True, False, False}, {p.Main.allowMultipleDataFiles, p.Main.useISAM, p.Main.showSplashScreen, p.Main.autoplot})
+            Assert.Equal(ControlChars.Tab, p.Main.defaultdelim)
         End Using
     End Sub
 
