@@ -42,7 +42,8 @@ Public Class frmChooseDatasource
         fProject.fWait.Show()
         fProject.fWait.Refresh()
         fProject.fShowData.Refresh()
-        ' Only a failed connect call clears this, and then the grid is not repopulated.
+        ' A failed connect call or an unknown file type clears this, and then the grid is not
+        ' repopulated.
         Dim sourceAdded As Boolean = True
         Select Case sourceExt
             Case "mdb"
@@ -57,6 +58,7 @@ Public Class frmChooseDatasource
                 End If
             Case Else
                 MsgBox("Invalid file type")
+                sourceAdded = False
         End Select
 
         If sourceAdded Then
@@ -72,6 +74,7 @@ Public Class frmChooseDatasource
             End If
         End If
         ' Reached on every path past the selection check, including a failed import.
+        fProject.fWait.Hide()
         Me.Close()
 
     End Sub
@@ -94,18 +97,26 @@ Public Class frmChooseDatasource
         Select Case dbType
             Case NSDBTypes.Access
                 If getAccessDBTableNames(True, dbLocation, tablenames) <> 0 Then
+                    fProject.fWait.Hide()
                     MsgBox(lastError)
                     Return -1
                 End If
             Case NSDBTypes.Excel
                 If getExcelDBWorksheetNames(dbLocation, tablenames) <> 0 Then
+                    fProject.fWait.Hide()
                     MsgBox(lastError)
                     Return -1
                 End If
             Case Else
+                fProject.fWait.Hide()
                 Return -1
         End Select
         fProject.fWait.Hide()
+        cbSelect.Items.Clear()
+        For Each tableName As String In tablenames
+            If tableName <> vbNullString Then cbSelect.Items.Add(tableName)
+        Next
+        Return 0
 
     End Function
 

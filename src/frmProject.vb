@@ -120,11 +120,11 @@ Public Class frmProject
             Exit Sub
         Else
 
-            ' Only versionNumber 500 is accepted. On a mismatch the form is disposed before any
-            ' data-access events are hooked.
+            ' Only versionNumber 500 is accepted. On a mismatch no data-access events are hooked,
+            ' and the form is disposed once Load has returned.
             If checkIfNSAndDMVersionsMatch(NSApp) = False Then
                 NSApp = Nothing
-                Me.Dispose()
+                Me.BeginInvoke(New MethodInvoker(AddressOf Me.Dispose))
                 Exit Sub
             End If
 
@@ -633,6 +633,7 @@ Public Class frmProject
         rows = dtf.Select("DatasetName='" & datasetName.Replace("'", "''") & "'")
         If rows.Length < 1 Then
             MsgBox("Cannot find the table in the project definition file", 16, messageBoxTitle)
+            Exit Function
         End If
         datasource = rows(0).Item("DBLocation").ToString
         ' Only the file name of DBLocation is kept, so a source "D:\in\sales.csv" becomes
@@ -726,6 +727,8 @@ Public Class frmProject
         Dim f1 As New FileStream(configfilepath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
         Dim reader As New StreamReader(f1)
         Dim s As String = reader.ReadToEnd
+        reader.Close()
+        f1.Close()
         ' CompareMethod.Text makes the key match case-insensitive. InStr returns 0 when the key is
         ' absent, which leaves the field at its default.
         i = InStr(s, "allowmultipledatafiles", CompareMethod.Text)
@@ -790,8 +793,6 @@ Public Class frmProject
                 autoplot = True
             End If
         End If
-        reader.Close()
-        f1.Close()
         Return 0
 
     End Function
@@ -1094,6 +1095,8 @@ Public Class frmProject
             If j > i Then Exit For
             If datasetinfo.Rows(j).Item("saved").GetType Is GetType(Boolean) Then
                 saved = CBool(datasetinfo.Rows(j).Item("saved"))
+            Else
+                saved = False
             End If
             If saved = False Then
                 answer = MsgBox(datasetinfo.Rows(j).Item("DatasetName") & " is not saved. Do you want to save it now?", MsgBoxStyle.YesNo, messageBoxTitle)
@@ -1103,12 +1106,13 @@ Public Class frmProject
                     End If
                 ElseIf answer = MsgBoxResult.No Then
                     ' deleteDataset shows its own confirmation, so answering No here leads to a
-                    ' second prompt. The decrement of i assumes the dataset's row leaves
-                    ' datasetinfo.
+                    ' second prompt. i and j change only when the dataset's row left datasetinfo.
                     deleteDataset(CStr(datasetinfo.Rows(j).Item("DatasetName")))
-                    i = i - 1
-                    'after the deletion of a dataset start from the beginning of the datasetinfo table
-                    j = 0
+                    If datasetinfo.Rows.Count - 1 < i Then
+                        i = i - 1
+                        'after the deletion of a dataset start from the beginning of the datasetinfo table
+                        j = -1
+                    End If
                 End If
 
             End If
@@ -1130,6 +1134,8 @@ Public Class frmProject
         For j = 0 To datasetinfo.Rows.Count - 1
             If datasetinfo.Rows(j).Item("saved").GetType Is GetType(Boolean) Then
                 saved = CBool(datasetinfo.Rows(j).Item("saved"))
+            Else
+                saved = False
             End If
             If saved = False Then
                 projIsSaved = False
@@ -1448,7 +1454,7 @@ Public Class frmProject
     Public Sub FinishedEventHandler()
         If handleEvents And handleProgressFormEvents Then
             fShowProgress.pbar1.Value = 100
-            If InStr(progressMessage, "Error", CompareMethod.Text) <> 0 Then
+            If InStr(progressMessage, "Error", CompareMethod.Text) = 0 Then
                 fShowProgress.lblProgressMessage.Text = "Done"
             Else
                 fShowProgress.lblProgressMessage.Text = progressMessage

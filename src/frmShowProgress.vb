@@ -51,9 +51,9 @@ Partial Public Class frmShowProgress
         End If
         'Close progress form when the Finished event is raised.
         pbar1.Value = 100
-        ' A last message containing "Error" in any case ends as "Done"; any other message stays
-        ' shown.
-        If InStr(progressMessage, "Error", CompareMethod.Text) <> 0 Then
+        ' A last message containing "Error" in any case stays shown; any other message ends as
+        ' "Done".
+        If InStr(progressMessage, "Error", CompareMethod.Text) = 0 Then
             lblProgressMessage.Text = "Done"
         Else
             lblProgressMessage.Text = progressMessage

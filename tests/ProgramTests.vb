@@ -76,6 +76,18 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub ChooserListsTheTablesAndWorksheetsOfTheFileItOpens()
+        Using p As New RunningProgram
+            Dim chooser As New frmChooseDatasource With {.fProject = p.Main}
+            Assert.Equal(0, chooser.openDBandGetDatasources(CopyOfData("two_tables.mdb"), NSDBTypes.Access))
+            Assert.Equal(New Object() {"Sales", "Staff"}, chooser.cbSelect.Items.Cast(Of Object)().ToArray())
+            Assert.Equal(0, chooser.openDBandGetDatasources(CopyOfData("two_sheets.xls"), NSDBTypes.Excel))
+            Assert.Equal(New Object() {"Sheet1", "Prices"}, chooser.cbSelect.Items.Cast(Of Object)().ToArray())
+            Assert.False(p.Main.fWait.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PasswordDatabaseAsksForItsPassword()
         Using p As New RunningProgram
             p.Password = "secret"
@@ -170,6 +182,16 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub SavingADatasetWithoutItsDefinitionRowEndsWithItsMessage()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            masterDataset.Tables("NSDatasetsInfo").Rows.RemoveAt(0)
+            p.Main.mnuSaveDataset.PerformClick()
+            Assert.Equal({"Cannot find the table in the project definition file"}, p.Messages)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub FileThatIsNotAProjectLeavesAnEmptyUsableProject()
         Using p As New RunningProgram
             Dim bad As String = Path.Combine(TempDir(), "notes.xml")
@@ -213,6 +235,27 @@ Public Class ProgramTests
             Assert.True(File.Exists(dataset))
             Assert.True(File.Exists(project))
             Assert.True(CBool(masterDataset.Tables("NSDatasetsInfo").Rows(0)("saved")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveProjectAsksOnceForEachUnsavedDatasetAroundADeletion()
+        Using p As New RunningProgram
+            p.Main.allowMultipleDataFiles = True
+            For Each name As String In {"a", "b", "c", "d"}
+                p.ImportCsv(p.WriteCsv(name & ".csv"))
+            Next
+            Dim info As DataTable = masterDataset.Tables("NSDatasetsInfo")
+            info.Rows(2)("saved") = True
+            info.Rows(3)("saved") = DBNull.Value
+            ' a: not saved, then deleted; b and d: not saved, deletion declined.
+            For Each answer As DialogResult In {DialogResult.No, DialogResult.Yes}
+                p.Answers.Enqueue(answer)
+            Next
+            p.Files.Enqueue(Path.Combine(TempDir(), "proj.xml"))
+            p.Main.mnuSaveProject.PerformClick()
+            Assert.Equal({"a", "b", "d"}.SelectMany(Function(n) {n & "_Parent is not saved. Do you want to save it now?", "Do you really want to delete " & n & "_Parent?"}), p.Messages)
+            Assert.Equal("CaldeNex Data Manager - [proj*]", p.Main.Text)
         End Using
     End Sub
 

@@ -16,6 +16,10 @@ Public Class RunningProgram
     ''' </summary>
     Public Answer As DialogResult = DialogResult.No
     ''' <summary>
+    ''' The buttons pressed in the next message boxes, in turn, before Answer.
+    ''' </summary>
+    Public ReadOnly Answers As New Queue(Of DialogResult)
+    ''' <summary>
     ''' The files chosen in the next file dialogs, in turn; a dialog finding none is cancelled.
     ''' </summary>
     Public ReadOnly Files As New Queue(Of String)
@@ -70,7 +74,7 @@ Public Class RunningProgram
             If Not f.Visible Then Continue For
             If f.GetType().Name = "MessageBoxForm" Then
                 Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)))
-                f.DialogResult = Answer
+                f.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), Answer)
             ElseIf TypeOf f Is frmAskPassword Then
                 CType(f, frmAskPassword).txtPwd.Text = Password
                 CType(f, frmAskPassword).cmdOk.PerformClick()
