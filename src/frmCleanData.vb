@@ -50,19 +50,17 @@ Public Class frmCleanData
 			If dtToClean.Columns.IndexOf(colName) = -1 Or colName = "" Then colName = dtToClean.Columns(0).ColumnName
 
 			' Single quotes are doubled so a name containing ' still forms a valid Select filter.
-			' foundRows(0) expects a definition row for this column.
 			foundRows = clDataTable.Select("DatasetName='" & datasetToClean.Replace("'", "''") & "' AND colName='" & colName.Replace("'", "''") & "'")
 			' A column marked "skip" cannot be cleaned, so the first column is chosen instead.
-			If foundRows(0).Item("colType").ToString.ToLower = "skip" Then
+			If foundRows.Length > 0 AndAlso foundRows(0).Item("colType").ToString.ToLower = "skip" Then
 				colName = dtToClean.Columns(0).ColumnName
 			End If
 
             For i As Integer = 0 To dtToClean.Columns.Count - 1
                 foundRows = clDataTable.Select("DatasetName='" & datasetToClean.Replace("'", "''") & "' AND colName='" & dtToClean.Columns(i).ColumnName.Replace("'", "''") & "'")
 
-                ' The loop stops at the first column with no definition row, so no later column is
-                ' listed.
-                If foundRows.Length < 1 Then Exit For
+                ' A column with no definition row is left out of the list.
+                If foundRows.Length < 1 Then Continue For
                 If foundRows(0).Item("colType").ToString.ToLower <> "skip" Then
                     cmbChooseColumn.Items.Add(dtToClean.Columns(i).ColumnName)
                 End If
@@ -84,9 +82,11 @@ Public Class frmCleanData
             cmbFindWhat.Text = "Blank Cells"
             cmbReplaceWith.Text = "Random Value"
 
-            ' Reads colType again because colName may have been replaced above.
+            ' Reads colType again because colName may have been replaced above. A column with no
+            ' definition row is treated as numeric "Input", as in cmbChooseColumn_TextChanged.
             foundRows = clDataTable.Select("DatasetName='" & datasetToClean.Replace("'", "''") & "' AND colName='" & colName.Replace("'", "''") & "'")
-            colType = foundRows(0).Item("colType").ToString
+            colType = "Input"
+            If foundRows.Length > 0 Then colType = foundRows(0).Item("colType").ToString
 
             Me.Show()
             Me.BringToFront()

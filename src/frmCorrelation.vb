@@ -127,8 +127,8 @@ Public Class frmCorrelation
         lbColumns.Items.Clear()
 
         ' Cleared so ReDim Preserve starts new arrays and no bars from the previous column remain.
-        myX = Nothing
-        myY = Nothing
+        myX = New Single() {}
+        myY = New Single() {}
 
         For i = 0 To workingWithDataset.Columns.Count - 1
             currentRows = colDefDataset.Select("DatasetName='" & Replace(datasetName, "'", "''") & "' AND colName='" & Replace(workingWithDataset.Columns(i).ColumnName, "'", "''") & "'")

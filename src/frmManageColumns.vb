@@ -89,6 +89,8 @@ Public Class frmManageColumns
 
     Private Sub cmdDelete_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDelete.Click
         Dim response As MsgBoxResult
+        ' After a rename no column is selected, and there is nothing to delete.
+        If lblOldname.Text = "" Then Exit Sub
         response = MsgBox("Do you really want to delete " & lblOldname.Text & "? This action cannot be undone.", MsgBoxStyle.YesNo, fProject.messageBoxTitle)
         ' Only Yes or Ok goes ahead with the delete; closing the box or answering No leaves the
         ' column in place.

@@ -113,6 +113,11 @@ Partial Public Class frmPartitionData
                     MsgBox("Start Row must be a numeric value.")
                     Exit Sub
                 End If
+                ' As in tbEndRow_LostFocus, the block may not take every parent row.
+                If (CInt(Me.tbEndRow.Text) - CInt(Me.tbStartRow.Text) + 1) > (pTable.Rows.Count - 1) Then
+                    MsgBox("Cannot move all the rows from the parent dataset to the child dataset. Parent will become empty.")
+                    Exit Sub
+                End If
                 ReDim params(1)
                 ' Users enter 1-based row numbers, but createDataset receives 0-based indexes.
                 ' Rows 1 to 10 become 0 to 9.

@@ -97,6 +97,7 @@ Public Class frmPartitionDataMultiple
 
         Dim partitionParameter(1) As Object
         Dim sourceDatasetLasts As Boolean = False
+        Dim firstChild As String = ""
 
         sourceDataset = cmbDatasets.Text
         If masterDataset.Tables.IndexOf(sourceDataset) = -1 Then
@@ -135,17 +136,18 @@ Public Class frmPartitionDataMultiple
                 ' After the loop this holds the last child created, which cmdCreateAll_Click shows
                 ' in the master grid.
                 chosenDatasourceName = datasetName
+                If firstChild = "" Then firstChild = datasetName
             End If
         Next
 
         ' Deletion comes after the loop, so every child is built while the source table still
-        ' exists.
-        If sourceDatasetLasts Then
+        ' exists. A source left with rows, because a child was skipped or failed, is kept.
+        If sourceDatasetLasts And masterDataset.Tables(sourceDataset).Rows.Count = 0 Then
             If mdleDataAccess.deleteDataset(sourceDataset) <> 0 Then MsgBox(lastError)
-            ' The first grid row's child becomes master. Quotes are doubled so the label is valid
+            ' The first child created becomes master. Quotes are doubled so the label is valid
             ' inside the Select filter.
             Dim rowsOfchildDataset() As DataRow = _
-            masterDataset.Tables("NSDatasetsInfo").Select("DatasetName='" & Replace(CStr(grdfPartition(1, 1)), "'", "''") & "'")
+            masterDataset.Tables("NSDatasetsInfo").Select("DatasetName='" & Replace(firstChild, "'", "''") & "'")
             rowsOfchildDataset(0)("isMaster") = Boolean.Parse("True")
             rowsOfchildDataset(0).AcceptChanges()
         End If

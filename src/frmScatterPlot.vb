@@ -43,7 +43,7 @@ Partial Public Class frmScatterPlot
         For i = 0 To nsDatasetTable.Columns.Count - 1
             ' Each dataset column is looked up in NSDatasetsColdef; a column with no definition
             ' row is left out of the list.
-            dsColDef = nsColDef.Select("DatasetName='" & datasetName & "' AND colName='" & nsDatasetTable.Columns(i).ColumnName & "'")
+            dsColDef = nsColDef.Select("DatasetName='" & Replace(datasetName, "'", "''") & "' AND colName='" & Replace(nsDatasetTable.Columns(i).ColumnName, "'", "''") & "'")
             If dsColDef.Length > 0 Then
                 ' Skip and symbolic columns are excluded, so only numeric columns can be picked
                 ' for plotting.

@@ -1353,6 +1353,7 @@ Public Class frmSetupDatasets
                 Next
 
                 curBB.send("desiredFile. endCustomizeOfActiveFile ( FALSE )")
+                curBB.send("desiredFile. matchPEsWithColumns ( )")
             End If
         End If
 
@@ -1405,6 +1406,8 @@ Public Class frmSetupDatasets
 
                 Next
 
+                curBB.send("desiredFile. endCustomizeOfActiveFile ( FALSE )")
+                curBB.send("desiredFile. matchPEsWithColumns ( )")
             End If
         End If
 

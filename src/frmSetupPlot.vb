@@ -54,7 +54,7 @@ Public Class frmSetupPlot
             For colIndex = 0 To currentViewTable.Columns.Count - 1
                 ' Only columns with a definition row are listed; "skip" types and any type
                 ' containing "symbolic" are left out.
-                foundRows = colDefinitionsTable.Select("DatasetName='" & datasetName & "' AND colName='" & currentViewTable.Columns(colIndex).ColumnName & "'")
+                foundRows = colDefinitionsTable.Select("DatasetName='" & Replace(datasetName, "'", "''") & "' AND colName='" & Replace(currentViewTable.Columns(colIndex).ColumnName, "'", "''") & "'")
                 If foundRows.Length > 0 Then
                     If Not (foundRows(0).Item("colType").ToString.ToLower = "skip") And (InStr(foundRows(0).Item("colType").ToString.ToLower, "symbolic", CompareMethod.Text) = 0) Then
                         lbColumns.Items.Add(currentViewTable.Columns(colIndex).ColumnName)
@@ -160,6 +160,11 @@ Public Class frmSetupPlot
         fShowData.plotMaxY = CInt(maxY)
         ' The stored auto flag ends up following the checkbox, whatever the Try block set.
         fShowData.plotAutoY = cbAuto.Checked
+        ' With auto checked, the typed limits are kept for later but not drawn.
+        If cbAuto.Checked Then
+            minY = -1
+            maxY = -1
+        End If
 
         ReDim colIndexes(lbColumns.SelectedIndices.Count - 1)
 
@@ -211,6 +216,7 @@ Public Class frmSetupPlot
         ' Streaming always uses automatic Y scaling.
         If fShowData.customPlot(sourceDataset, colIndexes, startF, startR, -1, -1) <> 0 Then
             MsgBox(mdleErrorHandling.lastError)
+            interfaceLoading = False
         Else
             'Refresh the plot to make the cursor info in its proper place
 

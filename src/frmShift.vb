@@ -30,9 +30,7 @@ Partial Public Class frmShift
 
         'Validate shift amount
         If Not VerifyShiftAmount(txtNumShiftRows.Text) Then Exit Sub
-        ' Validation allows any positive whole number, but CInt throws for values beyond the
-        ' Integer range.
-        shiftAmount = CInt(txtNumShiftRows.Text)
+        shiftAmount = CLng(txtNumShiftRows.Text)
 
         'Find out what direction was selected
         If radUp.Checked = True Then

@@ -92,7 +92,7 @@ Public Class frmSummaryStats
         interfaceLoading = True
         If masterDataset.Tables(sourceDataset).Columns.IndexOf(colName) = -1 Then
             logError("Column does not exist in column collection of dataset")
-
+            interfaceLoading = False
             Return -1
         End If
 
@@ -105,7 +105,7 @@ Public Class frmSummaryStats
                 'check if there are rows for this column
                 If colDefRows.Length < 1 Then
                     logError("Cannot find column definition for the column.")
-
+                    interfaceLoading = False
                     Return -1
                 End If
 

@@ -29,6 +29,18 @@ Public Class CleanDataTests
     End Sub
 
     <Fact>
+    Public Sub ColumnWithoutADefinitionRowOpensTheDialogAndEndsAtTheCleansMessage()
+        Using p As New RunningProgram
+            ImportText(p, "gaps", "V,W|1,7|,8|5,9|")
+            masterDataset.Tables("NSDatasetsColDef").Select("colName='V'")(0).Delete()
+            Clean(p, 1, "Column Average")
+
+            Assert.Equal("Cannot find column definition. Project might be corrupted.", p.Messages(0))
+            Assert.True(IsDBNull(Values("gaps_Parent", "V")(1)))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InterpolationSpreadsTheGapOverARunOfBlanks()
         Using p As New RunningProgram
             ImportText(p, "gaps", "Day,V|1,10|2,|3,|4,|5,20|")

@@ -162,6 +162,7 @@ Public Class ColumnToolTests
             p.Main.fShowData.mnuManageColumns.PerformClick()
             p.Main.fManageColumns.tbNewname.Text = "Quantity"
             p.Main.fManageColumns.cmdRename.PerformClick()
+            p.Main.fManageColumns.cmdDelete.PerformClick()
             p.Main.fManageColumns.lbColumns.SelectedItem = "Region"
             p.Main.fManageColumns.cmdDelete.PerformClick()
             p.Main.fManageColumns.cmdClose.PerformClick()

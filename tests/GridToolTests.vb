@@ -60,6 +60,21 @@ Public Class GridToolTests
     End Sub
 
     <Fact>
+    Public Sub CorrelationOfAColumnLeftWithoutPartnersShowsAnEmptyList()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            SelectColumns(p, 1)
+            p.Main.fShowData.mnuCorrelation.PerformClick()
+            masterDataset.Tables("NSDatasetsColDef").Select("colName='Qty'")(0)("colType") = "Skip"
+            p.Main.fCorrelation.cmbColumns.Text = "Qty"
+            p.Main.fCorrelation.cmbColumns.Text = "Price"
+
+            Assert.Empty(p.Main.fCorrelation.lbColumns.Items)
+            Assert.Equal("Column is symbolic. Cannot find correlation for symbolic columns", p.Messages.Single())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub NumericToolsRefuseADatasetWithoutNumericColumns()
         Using p As New RunningProgram
             ImportText(p, "names", "Name,Region|ann,north|bob,south|")
@@ -86,6 +101,20 @@ Public Class GridToolTests
             p.Main.fSummaryStats.cmbColumns.Text = "Price"
             Assert.Equal({"sales_Parent", "2.75000", "1.50000", "4.00000"}, {g(1, 2), g(4, 2), g(7, 2), g(8, 2)})
             Assert.False(p.Main.fWait.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SummaryStatisticsGoOnAfterAColumnWithoutADefinitionRow()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            masterDataset.Tables("NSDatasetsColDef").Select("colName='Qty'")(0).Delete()
+            p.Main.fShowData.mnuSummaryStats.PerformClick()
+            p.Main.fSummaryStats.cmbColumns.Text = "Qty"
+            p.Main.fSummaryStats.cmbColumns.Text = "Region"
+
+            Assert.Equal("Cannot find column definition for the column.", p.Messages.Single())
+            Assert.Equal("Symbolic", p.Main.fSummaryStats.grdfSummary(3, 2))
         End Using
     End Sub
 
@@ -128,6 +157,24 @@ Public Class GridToolTests
     End Sub
 
     <Fact>
+    Public Sub PlotScalesItselfWhenAutoIsCheckedAfterLimitsWereTyped()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            SelectColumns(p, 2)
+            p.Main.fShowData.mnuPlot.PerformClick()
+            Dim f = p.Main.fSetupPlot
+            f.cbAuto.Checked = False
+            f.tbMInY.Text = "0"
+            f.tbMaxY.Text = "100"
+            f.cbAuto.Checked = True
+            f.cmdShowPlot.PerformClick()
+
+            Assert.True(p.Main.fShowData.crtMaster.ChartArea.AxisY.AutoMin)
+            Assert.True(p.Main.fShowData.plotAutoY)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ScatterPlotDrawsTheTwoSelectedColumns()
         Using p As New RunningProgram
             p.ImportCsv(p.WriteCsv("sales.csv"))
@@ -137,6 +184,19 @@ Public Class GridToolTests
 
             Assert.Equal("Qty vs Price", Series(p).Single().Label)
             Assert.Equal(New Double() {1.5, 2.5, 4, 3}, Series(p).Single().X.values)
+            Assert.Empty(p.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ScatterPlotTakesColumnNamesWithAnApostrophe()
+        Using p As New RunningProgram
+            ImportText(p, "shop", "Men's,Women's|1,2|3,5|")
+            SelectColumns(p, 1, 2)
+            p.Main.fShowData.mnuScatterPlot.PerformClick()
+            p.Main.fScatterPlot.cmdPlot.PerformClick()
+
+            Assert.Equal("Women's vs Men's", Series(p).Single().Label)
             Assert.Empty(p.Messages)
         End Using
     End Sub

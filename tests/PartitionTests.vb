@@ -61,7 +61,7 @@ Public Class PartitionTests
             p.Main.fShowData.mnuPartitionData.PerformClick()
             Dim f = p.Main.fPartitionData
             f.tbStartRow.Text = "1"
-            For Each endRow As String In {"last", "9"}
+            For Each endRow As String In {"last", "9", "4"}
                 f.tbEndRow.Text = endRow
                 f.cmdPartition.PerformClick()
             Next
@@ -69,7 +69,7 @@ Public Class PartitionTests
             f.tbNumberOfRows.Text = "4"
             f.cmdPartition.PerformClick()
 
-            Assert.Equal({"End Row must be a numeric value.", "End Row cannot be greater than the total number of rows in the parent dataset", "Total number of rows cannot be greater than or equal to total number of rows in the parent dataset"}, p.Messages)
+            Assert.Equal({"End Row must be a numeric value.", "End Row cannot be greater than the total number of rows in the parent dataset", "Cannot move all the rows from the parent dataset to the child dataset. Parent will become empty.", "Total number of rows cannot be greater than or equal to total number of rows in the parent dataset"}, p.Messages)
             Assert.Equal(4, masterDataset.Tables("sales_Parent").Rows.Count)
         End Using
     End Sub
@@ -88,6 +88,32 @@ Public Class PartitionTests
             Assert.Equal(New Object() {4.0}, Values("test", "Price"))
             Assert.Equal(New Object() {3.0}, Values("sales_Parent", "Price"))
             Assert.Equal({"sales_Parent", "train", "test"}, p.Main.fShowData.cmbDatasets.Items.Cast(Of String))
+            Assert.Empty(p.Messages)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BatchPartitionDeletesTheParentOnlyWhenEveryRowMoved()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            p.Main.fShowData.mnuPartitionBatch.PerformClick()
+            Dim g = p.Main.fPartitionBatch.grdfPartition
+            g(1, 1) = "" : g(1, 3) = 2
+            g(2, 1) = "test" : g(2, 3) = 2
+            p.Main.fPartitionBatch.cmdCreateAll.PerformClick()
+            Assert.Equal(New Object() {4.0, 3.0}, Values("sales_Parent", "Price"))
+            Assert.Equal(New Object() {1.5, 2.5}, Values("test", "Price"))
+
+            ' The shown dataset is now test; its first grid row makes no child.
+            p.Main.fShowData.mnuPartitionBatch.PerformClick()
+            g = p.Main.fPartitionBatch.grdfPartition
+            g.Rows.Count = 4
+            g(1, 1) = "none" : g(1, 3) = 0
+            g(2, 1) = "a" : g(2, 3) = 1
+            g(3, 1) = "b" : g(3, 3) = 1
+            p.Main.fPartitionBatch.cmdCreateAll.PerformClick()
+            Assert.Equal(-1, masterDataset.Tables.IndexOf("test"))
+            Assert.True(CBool(masterDataset.Tables("NSDatasetsInfo").Select("DatasetName='a'")(0)("isMaster")))
             Assert.Empty(p.Messages)
         End Using
     End Sub
