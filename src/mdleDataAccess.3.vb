@@ -587,7 +587,7 @@ Finished:
                 Case NS_PREPROCESS.Difference
                     For i = 1 To total_items - 1
 
-                        If colDataColumn.Rows(i).Item(columnIndex) Is Nothing Then
+                        If IsDBNull(colDataColumn.Rows(i).Item(columnIndex)) Then
                             ' The row number in the message is 1-based, so i = 4 is reported as
                             ' row 5.
                             logError("Blank cell encountered in row number " & i + 1 & ". Cannot continue processing.")
@@ -616,7 +616,7 @@ Finished:
                 Case NS_PREPROCESS.PercentDifference
                     For i = 1 To total_items - 1
 
-                        If colDataColumn.Rows(i).Item(columnIndex) Is Nothing Then
+                        If IsDBNull(colDataColumn.Rows(i).Item(columnIndex)) Then
                             logError("Blank cell encountered in row number " & i + 1 & ". Cannot continue processing.")
                             If raiseEvents Then RaiseEvent Finished()
                             GoTo Fail

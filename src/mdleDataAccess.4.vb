@@ -28,13 +28,13 @@ Public Shared Function addMovingAverageColumn(ByVal columnIndex As Int32, ByVal 
     Dim i As Int32
     Dim x As Double
     If raiseEvents Then RaiseEvent StartProcessing()
-    ' Rows before a full window store zero. For example, with windowSize 3, rows 0 and 1 get 0 and
-    ' the first computed average is at row 2.
-    For i = 0 To windowSize - 2
-        'store zero as moving average since the window size has not been reached
-        NSDataset.Rows(i).Item(MAcolName) = 0
-    Next
     Try
+        ' Rows before a full window store zero. For example, with windowSize 3, rows 0 and 1 get 0
+        ' and the first computed average is at row 2.
+        For i = 0 To windowSize - 2
+            'store zero as moving average since the window size has not been reached
+            NSDataset.Rows(i).Item(MAcolName) = 0
+        Next
         For i = windowSize - 1 To numRows - 1
             ' A True result from getAverageOfWindow means failure, so the function returns -1.
             If getAverageOfWindow(colData, i, windowSize, x) Then
@@ -263,6 +263,7 @@ Public Shared Function addSampleTable(ByVal sampleEvery As Int32, Optional ByVal
     'clean up if error occurs
     If 1 = 0 Then
 Cleanup:
+        masterDataset.Tables.Remove(destinationTable)
         destinationTable.Dispose()
         If raiseEvents Then RaiseEvent Finished()
         Return -1
@@ -482,7 +483,10 @@ Public Shared Function fillBlanksInDataTable(ByVal findWhat As Object, ByVal col
     If TableName = "" Then
         TableName = chosenDatasourceName
     Else
-        If masterDataset.Tables.IndexOf(TableName) = -1 Then mdleErrorHandling.logError(TableName & " cannot be found in dataset collection")
+        If masterDataset.Tables.IndexOf(TableName) = -1 Then
+            mdleErrorHandling.logError(TableName & " cannot be found in dataset collection")
+            Return -1
+        End If
     End If
     Dim data As DataTable = masterDataset.Tables(TableName)
     Dim max As Double

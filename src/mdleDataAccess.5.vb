@@ -27,6 +27,12 @@ Partial Public Class mdleDataAccess
         Dim rowNum As Integer = 0
         Dim randomRow As Integer
 
+        'Check if sourceDatasetName is actually present in masterDataset
+        If masterDataset.Tables.IndexOf(sourceDataSetName) = -1 Then
+            logError("Cannot find " & sourceDataSetName)
+            Return -1
+        End If
+
         If (selectionType = NS_PARTITIONDB_TYPES.RandomSelection_ByPercentage) Then
 
             'if selectionType is byPercentage then selectionParams(0) is cast as a double
@@ -61,13 +67,6 @@ Partial Public Class mdleDataAccess
             logError("Number of rows to be partitioned cannot be smaller than 1 or greater than the total number of rows in the dataset")
             Return -1
         End If
-
-        'Check if sourceDatasetName is actually present in masterDataset
-        If masterDataset.Tables.IndexOf(sourceDataSetName) = -1 Then
-            logError("Cannot find " & sourceDataSetName)
-            Return -1
-        End If
-
 
         'Check if newDatasetName is already present in masterDataset
         If (masterDataset.Tables.IndexOf(newDatasetName) <> -1) Then
@@ -871,7 +870,7 @@ ProcessingAborted:
         Next
 
         'column could have changed name or type field, accept those changes after the update
-        dt.AcceptChanges()
+        DSColTable.AcceptChanges()
 
         Return 0
 

@@ -44,7 +44,7 @@ Partial Public Class mdleDataAccess
         Next
 
         Dim SQLString As String
-        SQLString = "ALTER TABLE " & tableName & " " & colString
+        SQLString = "ALTER TABLE " & tableName & " ADD COLUMN " & colString
 
         'Open NS Project Data
         myConnection.ConnectionString = getConnectionString(nsDBLocation, "Access")
@@ -65,6 +65,7 @@ Partial Public Class mdleDataAccess
 
         Catch ex As Exception
             mdleErrorHandling.logError(ex.ToString)
+            myConnection.Close()
             Return -1
         End Try
 
@@ -170,6 +171,7 @@ Partial Public Class mdleDataAccess
 
         For i = 0 To dbTable.Rows.Count - 1
             If dbTable.Rows(i).Item("TABLE_NAME").ToString = tableName Then
+                myConnection.Close()
                 Return -1
             End If
         Next
@@ -230,6 +232,7 @@ Partial Public Class mdleDataAccess
 
             myCommand.ExecuteNonQuery()
         Catch ex As Exception
+            myConnection.Close()
             Return 1012
         End Try
 
@@ -300,7 +303,10 @@ Partial Public Class mdleDataAccess
         Dim retVal As Integer
         retVal = getInsertSQLCommand(datasetTableName, sqlString, "")
         ' Any nonzero result from building the statement aborts with -1.
-        If retVal Then Return -1
+        If retVal Then
+            myConnection.Close()
+            Return -1
+        End If
 
         'Modify insert commands with parameters 
         Try
@@ -327,6 +333,7 @@ Partial Public Class mdleDataAccess
 
         Catch ex As Exception
             mdleErrorHandling.logError(ex.ToString)
+            myConnection.Close()
             Return -1
         End Try
 
@@ -423,9 +430,9 @@ Partial Public Class mdleDataAccess
             Return -1
         End Try
 
-        ' The table is added only when the loop reaches the last existing table without a match.
-        ' masterDataset must therefore already hold at least one table, or the next line gets
-        ' Nothing.
+        ' The table is added when the loop reaches the last existing table without a match, or
+        ' here when masterDataset holds no table for the loop to run over.
+        If masterDataset.Tables.Count = 0 Then masterDataset.Tables.Add(tableName)
         For i = 0 To masterDataset.Tables.Count - 1
             If (masterDataset.Tables.Item(i).TableName = tableName) Then
                 Exit For
@@ -455,6 +462,7 @@ Partial Public Class mdleDataAccess
 
         Catch ex As Exception
             mdleErrorHandling.logError(ex.ToString)
+            myConnection.Close()
             Return -1
         End Try
 

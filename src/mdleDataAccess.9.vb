@@ -215,7 +215,7 @@ Partial Public Class mdleDataAccess
         Dim i As Integer
         Dim sum As Double
 
-        nr = columnData.Length - 1
+        nr = columnData.Length
         For i = 0 To nr - 1
             sum += columnData(i)
         Next
@@ -249,6 +249,8 @@ Partial Public Class mdleDataAccess
             checkColumnnamesForRepetition = -1
             Exit Function
         End Try
+        ' A missing table gives Nothing rather than an exception.
+        If dt Is Nothing Then Return -1
 
         totalNumCols = dt.Columns.Count
         For i = 0 To totalNumCols - 1

@@ -240,6 +240,15 @@ Namespace Global.System.Data.OleDb
                     ' Jet's COUNTER type is an auto-numbered Long: INTEGER PRIMARY KEY does that in SQLite.
                     If Regex.IsMatch(sql, "^\s*(CREATE|ALTER)\s+TABLE\b", RegexOptions.IgnoreCase) Then
                         sql = Regex.Replace(sql, "(?<=\S\s+)COUNTER(?=\s*(PRIMARY\b|,|\)))", "INTEGER", RegexOptions.IgnoreCase)
+                        ' Jet adds several columns in one ALTER TABLE ... ADD COLUMN a T, b T;
+                        ' SQLite adds one per statement.
+                        Dim add As Match = Regex.Match(sql, "^(\s*ALTER\s+TABLE\s+.+?\s+ADD\s+COLUMN\s+)(.+,.+)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+                        If add.Success Then
+                            For Each col As String In Regex.Split(add.Groups(2).Value, ",(?![^(]*\))")
+                                Execute(add.Groups(1).Value & col.Trim, ps)
+                            Next
+                            Return 0
+                        End If
                     End If
                     Using cmd As SqliteCommand = SqliteCommandFor(sql, ps)
                         Return cmd.ExecuteNonQuery()

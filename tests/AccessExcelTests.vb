@@ -50,6 +50,21 @@ Public Class AccessExcelTests
     End Sub
 
     <Fact>
+    Public Sub ColumnsAddedToTheProjectDatabaseArePulledIntoAnEmptyDataset()
+        NewProject()
+        Dim t As DataTable = masterDataset.Tables.Add("Tasks")
+        t.Columns.Add("Name", GetType(String))
+        t.Rows.Add("a")
+        Assert.Equal(0, createDatabase(Path.Combine(TempDir(), "project.mdb"), "Tasks", "Tasks", True))
+        Assert.Equal(0, addColumnsToTableInNSDB({"Hours", "Note"}, {"NUMBER", "TEXT(50)"}, "Tasks"))
+
+        masterDataset.Tables.Clear()
+        Assert.Equal(0, pullColumnsFromDatabase({"Name", "Hours", "Note"}, "Tasks"))
+        Assert.Equal({"Name", "Hours", "Note"}, masterDataset.Tables("Tasks").Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName))
+        Assert.Equal("a", masterDataset.Tables("Tasks").Rows.Cast(Of DataRow).Single()("Name"))
+    End Sub
+
+    <Fact>
     Public Sub ConnectToExcelLoadsWorksheetWithDefinitionRecords()
         NewProject()
         Assert.Equal(0, connectToExcel(CopyOfData("two_sheets.xls"), "Sheet1"))

@@ -185,4 +185,10 @@ Public Class ColumnToolTests
             Assert.Equal("Qty", masterDataset.Tables("sales_Parent").Columns(1).ColumnName)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub FreeColumnNameOfAMissingDatasetIsMinusOne()
+        NewProject()
+        Assert.Equal("-1", checkColumnnamesForRepetition("Price", "none"))
+    End Sub
 End Class

@@ -34,6 +34,22 @@ Public Class DatasetToolTests
     End Sub
 
     <Fact>
+    Public Sub CancelledSampleLeavesNoSampleDataset()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            p.Main.fShowData.mnuSample.PerformClick()
+            p.Main.fSample.txtSampleEvery.Text = "1"
+            Dim cancel As mdleDataAccess.StatusEventHandler = Sub(d, m) p.Main.fShowProgress.cmdCancel.PerformClick()
+            AddHandler mdleDataAccess.Status, cancel
+            p.Main.fSample.cmdOK.PerformClick()
+            RemoveHandler mdleDataAccess.Status, cancel
+
+            Assert.Equal("Processing aborted on user request", p.Messages.Single())
+            Assert.Equal(-1, masterDataset.Tables.IndexOf("sales_Parent_Sample"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RandomizeRowsMakesAShuffledCopy()
         Using p As New RunningProgram
             p.ImportCsv(p.WriteCsv("sales.csv"))

@@ -75,6 +75,13 @@ Public Class PartitionTests
     End Sub
 
     <Fact>
+    Public Sub RandomPartitionOfAMissingDatasetFails()
+        NewProject()
+        Assert.Equal(-1, createDataset("child", "none", NS_PARTITIONDB_TYPES.RandomSelection_ByPercentage, New Object() {50.0}))
+        Assert.Equal("Cannot find none", mdleErrorHandling.lastError)
+    End Sub
+
+    <Fact>
     Public Sub BatchPartitionCreatesEveryChildInTheTable()
         Using p As New RunningProgram
             p.ImportCsv(p.WriteCsv("sales.csv"))
