@@ -86,7 +86,7 @@ Partial Public Class mdleDataAccess
 
     ''' <summary>
     ''' Reads the header line of the text file, then fills a table named after the file in
-    ''' masterDataset through the Jet text driver. Returns -1 when setup, opening the reader or
+    ''' masterDataset through the Jet text driver. Returns -1 when setup, opening the file or
     ''' cleanup fails; a Fill failure is shown in a message box instead of logged.
     ''' </summary>
     Public Shared Function readTextFilesUsingISAM() As Integer
@@ -116,10 +116,11 @@ Partial Public Class mdleDataAccess
         chosenDatasourceName = "Glass_Data4.txt"
         masterDataset.Tables.Add(chosenDatasourceName)
 
-        Dim fs1 As New FileStream("C:\Documents and Settings\Jane Doe\My Documents\Visual Studio Projects\DB\Glass_Data4.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
+        Dim fs1 As FileStream
         Dim sr1 As StreamReader
 
         Try
+            fs1 = New FileStream("C:\Documents and Settings\Jane Doe\My Documents\Visual Studio Projects\DB\Glass_Data4.txt", FileMode.Open, FileAccess.Read, FileShare.Read)
             sr1 = New StreamReader(fs1)
         Catch ex As Exception
             mdleErrorHandling.logError(ex.ToString)

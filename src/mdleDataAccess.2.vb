@@ -28,10 +28,9 @@ Partial Public Class mdleDataAccess
         tmpStr = extractFileName(dataFileName, False, 0).Split(".")
 
         If tmpStr.Length <> 2 Then
-            ' dbType is shared and is not yet set for this call, so this reads the value left by
-            ' the previous import. A name that splits into other than two parts, such as
-            ' "data.v2.csv" (three parts), goes on only if that earlier value was NS_MATRIX.
-            If dbType <> DBTypeEnum.NS_MATRIX Then
+            ' A name that splits into other than two parts, such as "data.v2.csv" (three parts),
+            ' goes on only as a text file, not as an Access or Excel file.
+            If tmpStr(tmpStr.Length - 1).ToLower = "mdb" Or tmpStr(tmpStr.Length - 1).ToLower = "xls" Then
                 Return -1
             End If
         End If
@@ -164,7 +163,7 @@ Partial Public Class mdleDataAccess
                 ' params(0) must be a Boolean or the import fails. The meaning of the later slots
                 ' depends on the path. On the ISAM path they are 1 header flag, 2 delimiter, 3
                 ' detect delimiter, 4 isMaster, 5 precision flag. On the delimited path they are 1
-                ' delimiters, 2 numRowsFoundSet, 3 rows to skip, 4 rows found, 5 data rows, 6
+                ' delimiter, 2 numRowsFoundSet, 3 rows to skip, 4 rows found, 5 data rows, 6
                 ' isMaster, 7 precision flag. A slot of the wrong type is ignored.
                 If Not params Is Nothing Then
                     If params(0).GetType Is Type.GetType("System.Boolean") Then
@@ -212,7 +211,7 @@ Partial Public Class mdleDataAccess
                     If Not params Is Nothing Then
                         If params.Length > 1 Then
                             If params(1).GetType Is Type.GetType("System.Char") Then
-                                colDelimiters = params(1)
+                                colDelimiters = New Char() {params(1)}
                             End If
                             If params.Length > 2 Then
                                 If params(2).GetType Is Type.GetType("System.Boolean") Then
@@ -259,7 +258,7 @@ Partial Public Class mdleDataAccess
 
         'get the filename of the datasource
         dbloc = CStr(dr("DBLocation"))
-        sheetName = CStr(dr("DatasetName"))
+        sheetName = dr("DatasetName").ToString
 
         'setup the table schema
         If (setUpTableSchemaForDataImport(dr, overwriteDataTableIfExists)) Then
@@ -295,8 +294,8 @@ Partial Public Class mdleDataAccess
             myConnection.Open()
         Catch ex As Exception
             ' A password failure is detected only from the exception text. The AskForPassword
-            ' handler is expected to set passwordFromUser. When it stays empty, this returns 0
-            ' even though the connection did not open.
+            ' handler is expected to set passwordFromUser. When it stays empty, the failure is
+            ' logged and -1 returned.
             If InStr(ex.ToString().ToLower, "valid password", CompareMethod.Text) Then
                 If raiseEvents = True Then
                     RaiseEvent AskForPassword()
@@ -312,6 +311,9 @@ Partial Public Class mdleDataAccess
                         logError(exinner.ToString())
                         Return -1
                     End Try
+                Else
+                    logError(ex.ToString)
+                    Return -1
                 End If
             Else
                 logError(ex.ToString)
@@ -484,10 +486,10 @@ Partial Public Class mdleDataAccess
             dt3.Rows.Add(dt2.Rows(i).ItemArray)
         Next
         Try
-            ' An error here is logged but not returned.
             myDataAdapter.Update(dt3)
         Catch ex As Exception
             logError(ex.ToString)
+            Return -1
         End Try
 
         Try
@@ -645,8 +647,8 @@ Partial Public Class mdleDataAccess
         dtColDef = masterDataset.Tables("NSDatasetsColdef")
 
         ' A DataTable can belong to only one DataSet at a time, so both tables are detached,
-        ' written, then added back at the end of masterDataset.Tables. If WriteXml throws, both
-        ' tables stay out of masterDataset.
+        ' written, then added back at the end of masterDataset.Tables. If WriteXml fails, the
+        ' error is logged, both tables are still added back, and -1 is returned.
         masterDataset.Tables.Remove(dtProjInfo)
         masterDataset.Tables.Remove(dtColDef)
 
@@ -656,13 +658,18 @@ Partial Public Class mdleDataAccess
 
         ' WriteSchema embeds the schema, so column types come back when the file is read with its
         ' schema.
-        dstemp.WriteXml(filepath, XmlWriteMode.WriteSchema)
+        Try
+            dstemp.WriteXml(filepath, XmlWriteMode.WriteSchema)
+        Catch ex As Exception
+            logError(ex.ToString)
+            saveProject = -1
+        End Try
         dstemp.Tables.Remove(dtProjInfo)
         dstemp.Tables.Remove(dtColDef)
 
         masterDataset.Tables.Add(dtProjInfo)
         masterDataset.Tables.Add(dtColDef)
-        Return 0
+        Return saveProject
     End Function
 
 #End Region

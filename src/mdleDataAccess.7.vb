@@ -42,7 +42,7 @@ Partial Public Class mdleDataAccess
                 returnVal = 1018
                 noFileFound = True
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo CloseWorkbook
+                GoTo closeBooks
             End Try
 
             Try
@@ -61,10 +61,10 @@ Partial Public Class mdleDataAccess
                 returnVal = 10110
                 noFileFound = True
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo cellrangelast
+                GoTo closeSheets
             End Try
             Try
-                cellRange = xlapp.Range("A1")
+                cellRange = xlSheet.Range("A1")
             Catch ex As Exception
                 returnVal = 1019
                 noFileFound = True
@@ -74,7 +74,7 @@ Partial Public Class mdleDataAccess
             Try
                 ' End(xlToRight) stops before the first blank cell, so the width comes only from
                 ' the unbroken run of headers starting at A1.
-                columnrangefirstCell = xlapp.Range(cellRange, cellRange.End(Excel.XlDirection.xlToRight))
+                columnrangefirstCell = xlSheet.Range(cellRange, cellRange.End(Excel.XlDirection.xlToRight))
             Catch ex As Exception
                 returnVal = 1019
                 noFileFound = True
@@ -84,7 +84,7 @@ Partial Public Class mdleDataAccess
             Try
                 ' The block spans from A1 to row 15 of the last contiguous header column. For
                 ' example, headers in A1:D1 give A1:D15, which is 15 rows by 4 columns.
-                rowLabelsRange = xlapp.Cells(15, columnrangefirstCell.Columns.Count)
+                rowLabelsRange = xlSheet.Cells(15, columnrangefirstCell.Columns.Count)
             Catch ex As Exception
                 returnVal = 1019
                 noFileFound = True
@@ -92,7 +92,7 @@ Partial Public Class mdleDataAccess
                 GoTo rowLabelsRangecellrangefirstCell
             End Try
             Try
-                columnRange = xlapp.Range(columnrangefirstCell, rowLabelsRange)
+                columnRange = xlSheet.Range(columnrangefirstCell, rowLabelsRange)
 
             Catch ex As Exception
                 returnVal = 1019
@@ -355,7 +355,7 @@ quitApp:
                 forceColumnTypesToString = True
             End If
             If setDataColumnTypes(tableName, forceColumnTypesToString) <> 0 Then
-                Exit Function
+                Return -1
             End If
 
         End If

@@ -130,6 +130,7 @@ Partial Public Class mdleDataAccess
             'Find the column name of rows which had a standard deviation of 0
             ' A single remaining line has no standard deviation (DBNull) and matches no set.
             result = 0
+            foundrow = New Integer() {}
             For i = 0 To dtanalysis.Columns.Count - 1
                 If Not IsDBNull(dtanalysis.Rows(0)(i)) AndAlso dtanalysis.Rows(0)(i) = 0 Then
                     ReDim Preserve foundrow(0 To result)

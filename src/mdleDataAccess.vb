@@ -101,7 +101,7 @@ Partial Public Class mdleDataAccess
         Select Case databaseType
 
             Case NSDBTypes.Access
-                connectToAccess(dbLocation, autoPickDatasource, , CBool(permissionsFile), CBool(userID), passwd)
+                connectToAccess(dbLocation, autoPickDatasource, passwd:=passwd)
 
             Case NSDBTypes.Excel
                 connectToExcel(dbLocation, autoPickDatasource)
@@ -149,7 +149,7 @@ Partial Public Class mdleDataAccess
         Catch e As Exception
             ' Only a failure whose message contains "valid password" leads to the prompt. The
             ' AskForPassword handler is expected to fill passwordFromUser. If it is still empty
-            ' afterwards, no second Open is tried.
+            ' afterwards, no second Open is tried: the failure is logged and -1 returned.
             If InStr(e.ToString.ToLower, "valid password", CompareMethod.Text) Then
                 'bring up request for password dialog box:
                 If (raiseEvents) Then
@@ -165,6 +165,9 @@ Partial Public Class mdleDataAccess
                         logError(e2.ToString)
                         Return -1
                     End Try
+                Else
+                    logError(e.ToString)
+                    Return -1
                 End If
             Else
                 logError(e.ToString)
@@ -174,6 +177,7 @@ Partial Public Class mdleDataAccess
 
         ret = getAccessDBTableNames(False, "", Nothing)
         If ret <> 0 Then
+            myConnection.Close()
             Return ret
         End If
 
@@ -181,6 +185,7 @@ Partial Public Class mdleDataAccess
         tableName = pickTable(datasourceNames, tableName, True)
         If tableName = "" Then
             'user canceled....
+            myConnection.Close()
             Return -1
         End If
 
@@ -193,6 +198,7 @@ Partial Public Class mdleDataAccess
         End If
 
         If getAccessDBColumnNames(tableName, Nothing) <> 0 Then
+            myConnection.Close()
             Return -1
         End If
 
@@ -224,6 +230,7 @@ Partial Public Class mdleDataAccess
             myDataAdapter.Fill(masterDataset, datasetName)
         Catch e As Exception
             logError(e.ToString)
+            myConnection.Close()
             Return -1
         End Try
 
@@ -471,10 +478,10 @@ Partial Public Class mdleDataAccess
         End If
 
         If splitRows(dbLocation, mydelimiter, fieldNamesExist, numRowstoSkip, numRowsToRead, numFields, datasetName, skipSchemaSetup, forceColumnTypesToString, autodetectDelims) <> 0 Then
+            newStreamReader.Close()
             Return -1
         End If
 
-        ' The file is closed only after splitRows has succeeded.
         newStreamReader.Close()
         newFstream.Close()
         System.GC.Collect()

@@ -1,5 +1,5 @@
 Public Class mdleProject
-    Public Shared fProjectInstances() As frmProject
+    Public Shared fProjectInstances() As frmProject = {}
     Public Shared currentProjectInstance As frmProject
     Public Shared currentProjectInstanceIndex As Int32
 
@@ -8,7 +8,7 @@ Public Class mdleProject
     ''' </summary>
     Public Shared Function addProjectInstance(ByRef showdataForm As frmProject) As Int32
         Try
-            ReDim Preserve fProjectInstances(fProjectInstances.Length + 1)
+            ReDim Preserve fProjectInstances(fProjectInstances.Length)
             fProjectInstances(UBound(fProjectInstances)) = showdataForm
         Catch ex As Exception
             mdleErrorHandling.logError(ex.ToString)

@@ -80,47 +80,9 @@ Namespace Global.Excel
             End Get
         End Property
 
-        ' On the active sheet, the first one of the workbook. Range("A1"), Range("A1:D15") or
-        ' Range(firstCell, lastCell).
-        Public ReadOnly Property Range(cell1 As Object, Optional cell2 As Object = Nothing) As Range
-            Get
-                Dim a As Range = If(TypeOf cell1 Is Range, cell1, Address(cell1))
-                If cell2 Is Nothing Then Return a
-                Dim b As Range = If(TypeOf cell2 Is Range, cell2, Address(cell2))
-                Return New Range(a.Sheet, Math.Min(a.Row1, b.Row1), Math.Min(a.Col1, b.Col1), Math.Max(a.Row2, b.Row2), Math.Max(a.Col2, b.Col2))
-            End Get
-        End Property
-
-        Public ReadOnly Property Cells(row As Integer, column As Integer) As Range
-            Get
-                Return New Range(ActiveSheet, row, column, row, column)
-            End Get
-        End Property
-
         Public Sub Quit()
             ActiveWorkbook = Nothing
         End Sub
-
-        Private ReadOnly Property ActiveSheet As Worksheet
-            Get
-                Return Worksheets(1)
-            End Get
-        End Property
-
-        ' "B3" or "A1:D15".
-        Private Function Address(text As String) As Range
-            Dim parts As String() = text.Replace("$", "").ToUpper.Split(":"c)
-            Dim cell = Function(s As String) As Integer()
-                           Dim col As Integer = 0, i As Integer = 0
-                           Do While i < s.Length AndAlso Char.IsLetter(s(i))
-                               col = col * 26 + (AscW(s(i)) - 64) : i += 1
-                           Loop
-                           If col = 0 OrElse i = s.Length Then Throw New ArgumentException("Not a cell address: " & text)
-                           Return New Integer() {CInt(s.Substring(i)), col}
-                       End Function
-            Dim a As Integer() = cell(parts(0)), b As Integer() = cell(parts(parts.Length - 1))
-            Return New Range(ActiveSheet, a(0), a(1), b(0), b(1))
-        End Function
     End Class
 
     Public Class Workbooks
@@ -189,6 +151,37 @@ Namespace Global.Excel
                 Return data.TableName
             End Get
         End Property
+
+        ' Range("A1"), Range("A1:D15") or Range(firstCell, lastCell), on this sheet.
+        Public ReadOnly Property Range(cell1 As Object, Optional cell2 As Object = Nothing) As Range
+            Get
+                Dim a As Range = If(TypeOf cell1 Is Range, cell1, Address(cell1))
+                If cell2 Is Nothing Then Return a
+                Dim b As Range = If(TypeOf cell2 Is Range, cell2, Address(cell2))
+                Return New Range(a.Sheet, Math.Min(a.Row1, b.Row1), Math.Min(a.Col1, b.Col1), Math.Max(a.Row2, b.Row2), Math.Max(a.Col2, b.Col2))
+            End Get
+        End Property
+
+        Public ReadOnly Property Cells(row As Integer, column As Integer) As Range
+            Get
+                Return New Range(Me, row, column, row, column)
+            End Get
+        End Property
+
+        ' "B3" or "A1:D15".
+        Private Function Address(text As String) As Range
+            Dim parts As String() = text.Replace("$", "").ToUpper.Split(":"c)
+            Dim cell = Function(s As String) As Integer()
+                           Dim col As Integer = 0, i As Integer = 0
+                           Do While i < s.Length AndAlso Char.IsLetter(s(i))
+                               col = col * 26 + (AscW(s(i)) - 64) : i += 1
+                           Loop
+                           If col = 0 OrElse i = s.Length Then Throw New ArgumentException("Not a cell address: " & text)
+                           Return New Integer() {CInt(s.Substring(i)), col}
+                       End Function
+            Dim a As Integer() = cell(parts(0)), b As Integer() = cell(parts(parts.Length - 1))
+            Return New Range(Me, a(0), a(1), b(0), b(1))
+        End Function
 
         ' 1-based; Nothing for an empty cell.
         Friend Function Cell(row As Integer, col As Integer) As Object

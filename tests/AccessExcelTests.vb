@@ -38,6 +38,22 @@ Public Class AccessExcelTests
     End Sub
 
     <Fact>
+    Public Sub FormattingDataComesFromTheNamedWorksheet()
+        Dim data As Object(,) = CType(getWorksheetDataForFormatting(CopyOfData("two_sheets.xls"), "Prices"), Object(,))
+        Assert.Equal("Item", data(1, 1))
+        Assert.Equal("pear", data(3, 1))
+        Assert.Equal(2, data.GetLength(1))
+    End Sub
+
+    <Fact>
+    Public Sub FormattingDataOfUnknownSheetGives10110AndDamagedFile1018()
+        Dim bad As String = Path.Combine(TempDir(), "bad.xls")
+        File.WriteAllText(bad, "not a workbook")
+        Assert.Equal(10110, getWorksheetDataForFormatting(CopyOfData("two_sheets.xls"), "NoSuch"))
+        Assert.Equal(1018, getWorksheetDataForFormatting(bad, "Sheet1"))
+    End Sub
+
+    <Fact>
     Public Sub ConnectToAccessLoadsTableWithDefinitionRecords()
         NewProject()
         Assert.Equal(0, connectToAccess(CopyOfData("two_tables.mdb"), "Sales"))
@@ -85,6 +101,27 @@ Public Class AccessExcelTests
         Assert.NotEqual(0, ConnectWithAnswer(""))
         Assert.True(asked)
         Assert.Equal(-1, masterDataset.Tables.IndexOf("Readings"))
+    End Sub
+
+    <Fact>
+    Public Sub TableNamesOfPasswordDatabaseFailAndLogWhenNoPasswordIsGiven()
+        mdleErrorHandling.lastError = ""
+        answer = ""
+        AddHandler mdleDataAccess.AskForPassword, AddressOf OnAskForPassword
+        Try
+            Assert.Equal(-1, getAccessDBTableNames(True, CopyOfData("password.mdb")))
+        Finally
+            RemoveHandler mdleDataAccess.AskForPassword, AddressOf OnAskForPassword
+        End Try
+        Assert.True(asked)
+        Assert.Contains("valid password", mdleErrorHandling.lastError)
+    End Sub
+
+    <Fact>
+    Public Sub GetDataLoadsAccessTableWithTheGivenPassword()
+        NewProject()
+        Assert.Equal(0, getData(CopyOfData("password.mdb"), NSDBTypes.Access, "Readings", passwd:="secret"))
+        Assert.Equal(2, masterDataset.Tables("Readings").Rows.Count)
     End Sub
 
     <Fact>

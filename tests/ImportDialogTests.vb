@@ -46,6 +46,15 @@ Public Class ImportDialogTests
     End Sub
 
     <Fact>
+    Public Sub SingleLineFileEndsWithTheInconsistentDelimitersMessage()
+        Using p As New RunningProgram
+            Dim preview = OpenInPreview(p, "header.csv", "Price,Qty,Region" & vbLf)
+            Assert.Equal({"Data file is either inconsistently delimited or has no data"}, p.Messages)
+            Assert.False(preview.Visible)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OkWithNoDelimiterTickedAsksForOne()
         Using p As New RunningProgram
             Dim preview = OpenInPreview(p, "sales.csv", "Price,Qty" & vbLf & "1,2" & vbLf)

@@ -43,6 +43,12 @@ Public Class TextDataTests
     End Sub
 
     <Fact>
+    Public Sub OldTextDriverReaderFailsWhenItsFileIsMissing()
+        NewProject()
+        Assert.Equal(-1, readTextFilesUsingISAM())
+    End Sub
+
+    <Fact>
     Public Sub ImportTakesNumericFirstRowAsData()
         NewProject()
         Dim f As String = Path.Combine(TempDir(), "nums.csv")
@@ -101,6 +107,16 @@ Public Class TextDataTests
         Assert.Contains("[out.csv]", File.ReadAllText(Path.Combine(Path.GetDirectoryName(out), "schema.ini")))
         Assert.Equal(0, convertTextFileToDataSet(out, New Char() {","c}))
         AssertSameRows(masterDataset.Tables("salescsv"), masterDataset.Tables("outcsv"))
+    End Sub
+
+    <Fact>
+    Public Sub JetTextSaveFailsWhenTheRowsCannotBeWritten()
+        NewProject()
+        convertTextFileToDataSet(CopyOfData("sales.csv"), New Char() {","c})
+        masterDataset.Tables("salescsv").Columns.Add("Day", GetType(DateTime))
+        masterDataset.Tables("salescsv").Rows(0)("Day") = #1/2/2026#
+
+        Assert.Equal(-1, createTextFileFromDataset(True, Path.Combine(TempDir(), "out.csv"), "salescsv"))
     End Sub
 
     <Fact>
