@@ -1125,6 +1125,8 @@ Public Class frmProject
 
         If mdleDataAccess.saveProject(projLocation) <> 0 Then
             MsgBox(lastError, 16, messageBoxTitle)
+            fWait.Hide()
+            Exit Sub
         End If
 
         projIsSaved = True
@@ -1180,6 +1182,8 @@ Public Class frmProject
 
         If mdleDataAccess.saveProject(projLocation) <> 0 Then
             MsgBox(lastError, 16, messageBoxTitle)
+            fWait.Hide()
+            Exit Sub
         End If
         fWait.Hide()
         projIsSaved = True

@@ -182,6 +182,17 @@ Public Class ProgramTests
     End Sub
 
     <Fact>
+    Public Sub ProjectSavedToAMissingFolderStaysUnsaved()
+        Using p As New RunningProgram
+            p.ImportCsv(p.WriteCsv("sales.csv"))
+            p.Files.Enqueue(Path.Combine(TempDir(), "none", "proj.xml"))
+            p.Main.mnuSaveProjectAs.PerformClick()
+            Assert.Single(p.Messages)
+            Assert.EndsWith("*]", p.Main.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SavingADatasetWithoutItsDefinitionRowEndsWithItsMessage()
         Using p As New RunningProgram
             p.ImportCsv(p.WriteCsv("sales.csv"))
