@@ -30,7 +30,8 @@ Public Class frmSummaryStats
 
         If (masterDataset.Tables.IndexOf(datasetName) = -1) Then
             logError("Cannot find " & datasetName)
-
+            fProject.fWait.Hide()
+            interfaceLoading = False
             Return -1
         End If
 
