@@ -581,6 +581,12 @@ Finished:
         'Write the differnetial data into the new column, the first element of the new column 
         'is set to 0 beacuse its differnece from non existing past value is taken to be zero
         colDataColumn.Rows(0).Item(addedColumnName) = 0
+        ' The loops below check each row from the second on, so a blank first row is caught here.
+        If IsDBNull(colDataColumn.Rows(0).Item(columnIndex)) Then
+            logError("Blank cell encountered in row number 1. Cannot continue processing.")
+            If raiseEvents Then RaiseEvent Finished()
+            GoTo Fail
+        End If
 
         Try
             Select Case diffType

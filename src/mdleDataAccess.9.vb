@@ -494,7 +494,7 @@ Partial Public Class mdleDataAccess
         Dim tempTypeName As String
         Dim isMaster As Boolean
 
-        masterDSname = dr("DatasetName")
+        masterDSname = dr("DatasetName").ToString
         'First get the column definitions for this dataset
         dcRows = masterDataset.Tables("NSDatasetsColDef").Select("DatasetName='" & Replace(masterDSname, "'", "''") & "'")
 

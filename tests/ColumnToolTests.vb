@@ -118,6 +118,14 @@ Public Class ColumnToolTests
             Assert.EndsWith("*]", p.Main.Text)
             Assert.Empty(p.Messages)
         End Using
+        Using p As New RunningProgram
+            ImportText(p, "gaps", "V,W|,1|2,2|5,3|")
+            SelectColumns(p, 1)
+            p.Main.fShowData.mnuPercentDifference.PerformClick()
+
+            Assert.Equal({"Blank cell encountered in row number 1. Cannot continue processing."}, p.Messages)
+            Assert.Equal(2, masterDataset.Tables("gaps_Parent").Columns.Count)
+        End Using
     End Sub
 
     <Fact>

@@ -68,6 +68,10 @@ Public Class ProjectTests
         Assert.Equal(0, loadDataset(masterDataset.Tables("NSDatasetsInfo").Rows(0), "", True, New Object() {False, ";"c}))
 
         Assert.Equal(2.0, CDbl(masterDataset.Tables("semicsv").Rows(0)("B")))
+
+        masterDataset.Tables("NSDatasetsInfo").Rows(0)("DatasetName") = DBNull.Value
+        Assert.Equal(-1, loadDataset(masterDataset.Tables("NSDatasetsInfo").Rows(0), "", True, Nothing))
+        Assert.StartsWith("There are 0 columns found", mdleErrorHandling.lastError)
     End Sub
 
     <Fact>
