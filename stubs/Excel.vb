@@ -1,8 +1,8 @@
 ' Stand-in for the Excel COM interop (namespace Excel, as an old tlbimp Interop.Excel gives it),
 ' for Microsoft.Office.Core (imported only) and, as ObbeMex.Marshal.ReleaseComObject, for the
 ' COM release of those objects (Mono's throws on managed objects). Only the members that
-' mdleDataAccess.7.vb calls. The workbook is read whole by ExcelDataReader (NuGet) when it is
-' opened; Excel.XlsFile also serves the Jet stand-in's Excel path (stubs/OleDb.vb).
+' mdleDataAccess.ExcelAndTextRows.vb calls. The workbook is read whole by ExcelDataReader (NuGet)
+' when it is opened; Excel.XlsFile also serves the Jet stand-in's Excel path (stubs/OleDb.vb).
 Option Strict Off
 Imports System.IO
 Imports ExcelDataReader
@@ -15,7 +15,8 @@ Public NotInheritable Class Marshal
     End Sub
 End Class
 
-' Imported by mdleDataAccess.6.vb, nothing of it used; the empty namespace is enough to compile.
+' Imported by mdleDataAccess.AccessDatabase.vb, nothing of it used; the empty namespace is enough
+' to compile.
 Namespace Global.Microsoft.Office.Core
 End Namespace
 
