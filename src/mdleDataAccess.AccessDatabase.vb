@@ -143,9 +143,7 @@ Partial Public Class mdleDataAccess
         '-----------------------------------------------------------------
         'Open Connection to Database
         '-----------------------------------------------------------------
-        Dim l_ConnectionString As String
-        l_ConnectionString = getConnectionString(fileLocation, "Access")
-        myConnection.ConnectionString = l_ConnectionString
+        myConnection.ConnectionString = getConnectionString(fileLocation, "Access")
 
         Try
             myConnection.Open()
@@ -276,7 +274,6 @@ Partial Public Class mdleDataAccess
     ''' </summary>
     Public Shared Function fillDataInDatabase(ByVal fileLocation As String, ByVal datasetTableName As String) As Integer
 
-        Dim l_ConnectionString As String
         Dim sqlString As String
         Dim i As Integer
         Dim fieldName As String
@@ -290,8 +287,7 @@ Partial Public Class mdleDataAccess
             Return -1
         End Try
 
-        l_ConnectionString = getConnectionString(fileLocation, "Access")
-        myConnection.ConnectionString = l_ConnectionString
+        myConnection.ConnectionString = getConnectionString(fileLocation, "Access")
 
         Try
             myConnection.Open()
@@ -497,7 +493,6 @@ Partial Public Class mdleDataAccess
     ''' </summary>
     Public Shared Function updateDataInDatabase(ByVal fileLocation As String, ByVal datasetTableName As String, Optional ByVal colNamesToUpdate() As String = Nothing, Optional ByVal colTypesToUpdate() As String = Nothing) As Integer
 
-        Dim l_ConnectionString As String
         Dim sqlString As String
         Dim dbDataTable As System.Data.DataTable
         Dim i As Integer
@@ -520,8 +515,7 @@ Partial Public Class mdleDataAccess
             Return -1
         End Try
 
-        l_ConnectionString = getConnectionString(fileLocation, "Access")
-        myConnection.ConnectionString = l_ConnectionString
+        myConnection.ConnectionString = getConnectionString(fileLocation, "Access")
 
         Dim retVal As Integer
         retVal = getUpdateSQLCommand(datasetTableName, sqlString, colNamesToUpdate)
@@ -720,7 +714,7 @@ Partial Public Class mdleDataAccess
 
             Case "excel"
                 ' The Excel version string is wrapped in double quotes inside Extended Properties.
-                l_ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dbLocation & ";Extended Properties=" & Chr(34) & "Excel 8.0;" & Chr(34)
+                l_ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dbLocation & ";Extended Properties=" & ControlChars.Quote & "Excel 8.0;" & ControlChars.Quote
 
             Case "acceswithgrouppermissions"
                 l_ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & dbLocation & "; Jet OLEDB:Database Password=" & password
@@ -739,7 +733,7 @@ Partial Public Class mdleDataAccess
                         If params(0) = False Then columnHeader = "No"
                     End If
                 End If
-                propertiesString = {"Provider=Microsoft.Jet.OLEDB.4.0;Data source=", extractFilePath(dbLocation, False), ";Extended Properties=" & Chr(34) & "Text;HDR=", columnHeader, ";FMT=Delimited;" & Chr(34) & ";"}
+                propertiesString = {"Provider=Microsoft.Jet.OLEDB.4.0;Data source=", extractFilePath(dbLocation, False), ";Extended Properties=" & ControlChars.Quote & "Text;HDR=", columnHeader, ";FMT=Delimited;" & ControlChars.Quote & ";"}
                 l_ConnectionString = String.Concat(propertiesString)
 
             Case Else

@@ -349,17 +349,13 @@ Partial Public Class mdleDataAccess
         If raiseEvents Then RaiseEvent Finished()
 
         '===update the ProjectInfoTable====
-        Dim num_of_columns2 As Integer
-
-        Dim fields4 As String() = {"DatasetName", "DBLocation", "numColumns", "saved"}
-
-        num_of_columns2 = dt.Columns.Count
+        Dim infoColumns As String() = {"DatasetName", "DBLocation", "numColumns", "saved"}
 
 
-        ' Marks the dataset unsaved and stores its new column count. Values are matched to fields4
-        ' by position, so both arrays must keep the same order.
-        Dim data_DatasetInfo As Object() = {datasetName, "", num_of_columns2, Boolean.Parse("False")}
-        updateProjectInfoTable(data_DatasetInfo, fields4, False)
+        ' Marks the dataset unsaved and stores its new column count. Values are matched to
+        ' infoColumns by position, so both arrays must keep the same order.
+        Dim data_DatasetInfo As Object() = {datasetName, "", dt.Columns.Count, False}
+        updateProjectInfoTable(data_DatasetInfo, infoColumns, False)
 
 
         If addAsNewColumn Then
@@ -400,10 +396,10 @@ Finished:
                                    Optional ByVal datasetName As String = "") As Integer
         If datasetName = "" Then datasetName = chosenDatasourceName
         Dim colData() As Object
-        Dim colDataColumn As System.Data.DataTable
+        Dim sourceTable As System.Data.DataTable
         Dim colType As Type
 
-        colDataColumn = masterDataset.Tables(datasetName)
+        sourceTable = masterDataset.Tables(datasetName)
         colType = Type.GetType("System.Double")
 
         colData = getColumnData(columnIndex, datasetName, NSCOLTYPES.Input)
@@ -425,14 +421,14 @@ Finished:
 
         Dim addedColumnName As String
         Dim addedColumn As DataColumn
-        addedColumnName = colDataColumn.Columns.Item(columnIndex).ColumnName & "_Shifted(" & ShiftValue & ")"
+        addedColumnName = sourceTable.Columns.Item(columnIndex).ColumnName & "_Shifted(" & ShiftValue & ")"
 
         ' If they choose the same name as an existing column then we just prevent it from happening
         addedColumnName = checkColumnnamesForRepetition(addedColumnName, datasetName)
 
         addedColumn = New DataColumn(addedColumnName, colType)
         Try
-            colDataColumn.Columns.Add(addedColumn)
+            sourceTable.Columns.Add(addedColumn)
         Catch ex As Exception
             logError(ex.ToString)
             Return -1
@@ -450,16 +446,16 @@ Finished:
                 ' Any other ShiftType writes nothing.
                 If ShiftType = 1 Then
                     If x + ShiftValue > total_items - 1 Then
-                        colDataColumn.Rows(x).Item(addedColumnName) = 0
+                        sourceTable.Rows(x).Item(addedColumnName) = 0
                     Else
-                        colDataColumn.Rows(x).Item(addedColumnName) = colDataColumn.Rows(x + ShiftValue).Item(columnIndex)
+                        sourceTable.Rows(x).Item(addedColumnName) = sourceTable.Rows(x + ShiftValue).Item(columnIndex)
                     End If
                 End If
                 If ShiftType = 2 Then
                     If x < ShiftValue Then
-                        colDataColumn.Rows(x).Item(addedColumnName) = 0
+                        sourceTable.Rows(x).Item(addedColumnName) = 0
                     Else
-                        colDataColumn.Rows(x).Item(addedColumnName) = colDataColumn.Rows(x - ShiftValue).Item(columnIndex)
+                        sourceTable.Rows(x).Item(addedColumnName) = sourceTable.Rows(x - ShiftValue).Item(columnIndex)
                     End If
                 End If
 
@@ -485,23 +481,16 @@ Finished:
             GoTo Finished
         End Try
 
-        colDataColumn.AcceptChanges()
+        sourceTable.AcceptChanges()
 
         If raiseEvents Then RaiseEvent Finished()
 
         '===update the ProjectInfoTable====
 
-        Dim num_of_columns2 As Integer
+        Dim infoColumns As String() = {"DatasetName", "DBLocation", "numColumns", "saved"}
 
-
-
-        Dim fields4 As String() = {"DatasetName", "DBLocation", "numColumns", "saved"}
-
-
-        num_of_columns2 = colDataColumn.Columns.Count
-
-        Dim data_DatasetInfo As Object() = {datasetName, "", num_of_columns2, Boolean.Parse("False")}
-        updateProjectInfoTable(data_DatasetInfo, fields4, False)
+        Dim data_DatasetInfo As Object() = {datasetName, "", sourceTable.Columns.Count, False}
+        updateProjectInfoTable(data_DatasetInfo, infoColumns, False)
 
         'add the new column to the columnNames and colDefTable
         ReDim Preserve columnNames(masterDataset.Tables(datasetName).Columns.Count - 1)
@@ -511,11 +500,11 @@ Finished:
         num_of_columns = masterDataset.Tables(datasetName).Columns.Count
 
 
-        Return addRecordsToColDefTable(colDataColumn, Nothing, True, {addedColumnName})
+        Return addRecordsToColDefTable(sourceTable, Nothing, True, {addedColumnName})
 ' Reached on abort or error. Removes and disposes the added column, so the table is left with only
 ' its former columns.
 Finished:
-        colDataColumn.Columns.Remove(addedColumn)
+        sourceTable.Columns.Remove(addedColumn)
         addedColumn.Dispose()
         logError("Processing aborted on user request")
         Return -1
@@ -531,14 +520,14 @@ Finished:
                                         Optional ByVal datasetName As String = "") As Integer
         If datasetName = "" Then datasetName = chosenDatasourceName
         Dim colData() As Object
-        Dim colDataColumn As System.Data.DataTable
+        Dim sourceTable As System.Data.DataTable
         Dim colType As Type
 
         Dim addedColumnName As String
         Dim addedColumn As DataColumn
 
 
-        colDataColumn = masterDataset.Tables(datasetName)
+        sourceTable = masterDataset.Tables(datasetName)
         colType = Type.GetType("System.Double")
 
         colData = getColumnData(columnIndex, datasetName, NSCOLTYPES.Input)
@@ -562,7 +551,7 @@ Finished:
         ' create a new column for the request
         addedColumn = New DataColumn(addedColumnName, colType)
         Try
-            colDataColumn.Columns.Add(addedColumn)
+            sourceTable.Columns.Add(addedColumn)
         Catch ex As Exception
             logError(ex.ToString)
             Return -1
@@ -580,9 +569,9 @@ Finished:
 
         'Write the differnetial data into the new column, the first element of the new column 
         'is set to 0 beacuse its differnece from non existing past value is taken to be zero
-        colDataColumn.Rows(0).Item(addedColumnName) = 0
+        sourceTable.Rows(0).Item(addedColumnName) = 0
         ' The loops below check each row from the second on, so a blank first row is caught here.
-        If IsDBNull(colDataColumn.Rows(0).Item(columnIndex)) Then
+        If IsDBNull(sourceTable.Rows(0).Item(columnIndex)) Then
             logError("Blank cell encountered in row number 1. Cannot continue processing.")
             If raiseEvents Then RaiseEvent Finished()
             GoTo Fail
@@ -593,7 +582,7 @@ Finished:
                 Case NS_PREPROCESS.Difference
                     For i = 1 To total_items - 1
 
-                        If IsDBNull(colDataColumn.Rows(i).Item(columnIndex)) Then
+                        If IsDBNull(sourceTable.Rows(i).Item(columnIndex)) Then
                             ' The row number in the message is 1-based, so i = 4 is reported as
                             ' row 5.
                             logError("Blank cell encountered in row number " & i + 1 & ". Cannot continue processing.")
@@ -602,7 +591,7 @@ Finished:
                         Else
                             ' Change from the previous row. For example, 10 followed by 13 gives
                             ' 3.
-                            colDataColumn.Rows(i).Item(addedColumnName) = colDataColumn.Rows(i).Item(columnIndex) - colDataColumn.Rows(i - 1).Item(columnIndex)
+                            sourceTable.Rows(i).Item(addedColumnName) = sourceTable.Rows(i).Item(columnIndex) - sourceTable.Rows(i - 1).Item(columnIndex)
                         End If
 
                         If raiseEvents Then
@@ -622,18 +611,18 @@ Finished:
                 Case NS_PREPROCESS.PercentDifference
                     For i = 1 To total_items - 1
 
-                        If IsDBNull(colDataColumn.Rows(i).Item(columnIndex)) Then
+                        If IsDBNull(sourceTable.Rows(i).Item(columnIndex)) Then
                             logError("Blank cell encountered in row number " & i + 1 & ". Cannot continue processing.")
                             If raiseEvents Then RaiseEvent Finished()
                             GoTo Fail
                         Else
                             ' A zero in the previous row writes 0 instead of dividing by zero.
-                            If colDataColumn.Rows(i - 1).Item(columnIndex) = 0 Then
-                                colDataColumn.Rows(i).Item(addedColumnName) = 0
+                            If sourceTable.Rows(i - 1).Item(columnIndex) = 0 Then
+                                sourceTable.Rows(i).Item(addedColumnName) = 0
                             Else
                                 ' Percent change from the previous row. For example, 50 followed
                                 ' by 55 gives 100 * (55 - 50) / 50 = 10.
-                                colDataColumn.Rows(i).Item(addedColumnName) = 100 * ((colDataColumn.Rows(i).Item(columnIndex) - colDataColumn.Rows(i - 1).Item(columnIndex)) / colDataColumn.Rows(i - 1).Item(columnIndex))
+                                sourceTable.Rows(i).Item(addedColumnName) = 100 * ((sourceTable.Rows(i).Item(columnIndex) - sourceTable.Rows(i - 1).Item(columnIndex)) / sourceTable.Rows(i - 1).Item(columnIndex))
                             End If
                         End If
 
@@ -657,19 +646,15 @@ Finished:
             GoTo Fail
         End Try
 
-        colDataColumn.AcceptChanges()
+        sourceTable.AcceptChanges()
         If raiseEvents Then RaiseEvent Finished()
 
         '===update the ProjectInfoTable====
 
-        Dim num_of_columns2 As Integer
+        Dim infoColumns As String() = {"DatasetName", "DBLocation", "numColumns", "saved"}
 
-        Dim fields4 As String() = {"DatasetName", "DBLocation", "numColumns", "saved"}
-
-        num_of_columns2 = colDataColumn.Columns.Count
-
-        Dim data_DatasetInfo As Object() = {datasetName, "", num_of_columns2, Boolean.Parse("False")}
-        updateProjectInfoTable(data_DatasetInfo, fields4, False)
+        Dim data_DatasetInfo As Object() = {datasetName, "", sourceTable.Columns.Count, False}
+        updateProjectInfoTable(data_DatasetInfo, infoColumns, False)
 
 
         'add the new column to the columnNames and colDefTable
@@ -678,11 +663,11 @@ Finished:
         columnNames(masterDataset.Tables(datasetName).Columns.Count - 1) = addedColumnName
         num_of_columns = masterDataset.Tables(datasetName).Columns.Count
 
-        Return addRecordsToColDefTable(colDataColumn, Nothing, True, {addedColumnName})
+        Return addRecordsToColDefTable(sourceTable, Nothing, True, {addedColumnName})
 ' Reached on a blank cell, an abort or an exception. The new column is removed and disposed, and
 ' -1 is returned.
 Fail:
-        colDataColumn.Columns.Remove(addedColumn)
+        sourceTable.Columns.Remove(addedColumn)
         addedColumn.Dispose()
         Return -1
     End Function

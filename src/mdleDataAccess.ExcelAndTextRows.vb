@@ -10,27 +10,27 @@ Partial Public Class mdleDataAccess
     Public Shared Function getWorksheetDataForFormatting(ByVal dbLocation As String, ByVal WorksheetName As String) As Object
         Dim xlapp As New Excel.Application
         Dim sheetCount As Integer
-        Dim noFileFound As Boolean = False
+        Dim failed As Boolean = False
         Dim returnVal As Object = 0
         Dim xlBooks As Excel.Workbooks
         Dim xlBook As Excel.Workbook
         Dim xlSheet As Object
         Dim xlSheets As Excel.Sheets
-        Dim cellRange As Excel.Range
-        Dim columnrangefirstCell As Excel.Range
-        Dim rowLabelsRange As Excel.Range
-        Dim columnRange As Excel.Range
+        Dim firstCell As Excel.Range
+        Dim headerRange As Excel.Range
+        Dim lastCell As Excel.Range
+        Dim dataRange As Excel.Range
         Dim dataArr(,) As Object
 
         If Not System.IO.File.Exists(dbLocation) Then
-            noFileFound = True
+            failed = True
             returnVal = 1017
         Else
             Try
                 xlBooks = xlapp.Workbooks
             Catch ex As Exception
                 returnVal = 1018
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
                 GoTo closeBooks
             End Try
@@ -40,7 +40,7 @@ Partial Public Class mdleDataAccess
 
             Catch ex As Exception
                 returnVal = 1018
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
                 GoTo closeBooks
             End Try
@@ -51,7 +51,7 @@ Partial Public Class mdleDataAccess
                 num_of_datasources = sheetCount
             Catch ex As Exception
                 returnVal = 1019
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
                 GoTo closeSheets
             End Try
@@ -59,83 +59,81 @@ Partial Public Class mdleDataAccess
                 xlSheet = xlSheets(WorksheetName)
             Catch ex As Exception
                 returnVal = 10110
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
                 GoTo closeSheets
             End Try
             Try
-                cellRange = xlSheet.Range("A1")
+                firstCell = xlSheet.Range("A1")
             Catch ex As Exception
                 returnVal = 1019
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo cellrangefirstcell
+                GoTo releaseFirstCell
             End Try
             Try
                 ' End(xlToRight) stops before the first blank cell, so the width comes only from
                 ' the unbroken run of headers starting at A1.
-                columnrangefirstCell = xlSheet.Range(cellRange, cellRange.End(Excel.XlDirection.xlToRight))
+                headerRange = xlSheet.Range(firstCell, firstCell.End(Excel.XlDirection.xlToRight))
             Catch ex As Exception
                 returnVal = 1019
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo columnrangefirstCellrowLabelsRangecellrangefirstCell
+                GoTo releaseHeaderRange
             End Try
             Try
                 ' The block spans from A1 to row 15 of the last contiguous header column. For
                 ' example, headers in A1:D1 give A1:D15, which is 15 rows by 4 columns.
-                rowLabelsRange = xlSheet.Cells(15, columnrangefirstCell.Columns.Count)
+                lastCell = xlSheet.Cells(15, headerRange.Columns.Count)
             Catch ex As Exception
                 returnVal = 1019
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo rowLabelsRangecellrangefirstCell
+                GoTo releaseLastCell
             End Try
             Try
-                columnRange = xlSheet.Range(columnrangefirstCell, rowLabelsRange)
+                dataRange = xlSheet.Range(headerRange, lastCell)
 
             Catch ex As Exception
                 returnVal = 1019
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
-                GoTo columnRangerowLabelsRangecellrangefirstCell
+                GoTo releaseDataRange
             End Try
 
 
             Try
-                ReDim dataArr(columnRange.Rows.Count, columnRange.Columns.Count)
-                dataArr = columnRange.Value
+                dataArr = dataRange.Value
             Catch ex As Exception
                 returnVal = 1019
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
             End Try
-            If Not noFileFound Then
+            If Not failed Then
                 returnVal = dataArr
             Else
                 returnVal = 1019
             End If
 
-' Cleanup labels run in reverse order of acquisition, and each failure jumps to the label just
-' past the objects it never obtained. Reordering these blocks would release objects that were
-' never assigned.
-columnRangerowLabelsRangecellrangefirstCell:
+' Cleanup labels run in reverse order of acquisition, and each failure jumps to the label that
+' releases the object it was getting, so that all those obtained before it are released too.
+releaseDataRange:
 
-            Marshal.ReleaseComObject(columnRange)
-            columnRange = Nothing
-rowLabelsRangecellrangefirstCell:
-            Marshal.ReleaseComObject(rowLabelsRange)
-            rowLabelsRange = Nothing
-columnrangefirstCellrowLabelsRangecellrangefirstCell:
-            Marshal.ReleaseComObject(columnrangefirstCell)
+            Marshal.ReleaseComObject(dataRange)
+            dataRange = Nothing
+releaseLastCell:
+            Marshal.ReleaseComObject(lastCell)
+            lastCell = Nothing
+releaseHeaderRange:
+            Marshal.ReleaseComObject(headerRange)
 
-            columnrangefirstCell = Nothing
-cellrangefirstcell:
+            headerRange = Nothing
+releaseFirstCell:
 
-            Marshal.ReleaseComObject(cellRange)
-            cellRange = Nothing
+            Marshal.ReleaseComObject(firstCell)
+            firstCell = Nothing
 
-cellrangelast:
+releaseSheet:
 
             Marshal.ReleaseComObject(xlSheet)
 
@@ -180,11 +178,11 @@ closeBooks:
         Dim xlSheets As Excel.Sheets
         Dim xlSheet As Object
         Dim sheetCount As Integer
-        Dim noFileFound As Boolean = False
+        Dim failed As Boolean = False
         Dim i As Integer
 
         If Not System.IO.File.Exists(dbLocation) Then
-            noFileFound = True
+            failed = True
             getExcelDBWorksheetNames = 1017
             mdleErrorHandling.logError("Database file canno be found")
 
@@ -193,7 +191,7 @@ closeBooks:
             Try
                 xlBooks = xlapp.Workbooks
             Catch ex As Exception
-                noFileFound = True
+                failed = True
                 getExcelDBWorksheetNames = 1018
                 mdleErrorHandling.logError(ex.ToString)
                 GoTo quitApp
@@ -203,7 +201,7 @@ closeBooks:
                 xlBook = xlBooks.Open(dbLocation)
 
             Catch ex As Exception
-                noFileFound = True
+                failed = True
                 getExcelDBWorksheetNames = 1018
                 mdleErrorHandling.logError(ex.ToString)
                 GoTo closeBooks
@@ -213,7 +211,7 @@ closeBooks:
                 sheetCount = xlSheets.Count
             Catch ex As Exception
                 getExcelDBWorksheetNames = 1019
-                noFileFound = True
+                failed = True
                 mdleErrorHandling.logError(ex.ToString)
                 GoTo CloseWorkbook
             End Try

@@ -12,7 +12,7 @@ Partial Public Class mdleDataAccess
     Private Shared Function importDataIntoTable(ByVal dr As DataRow, ByVal tableName As String, Optional ByVal params() As Object = Nothing, Optional ByVal detectISAMUsability As Boolean = False, Optional ByVal useISAMParent As Boolean = False) As Integer
         Dim dataFileName As String
         Dim tmpStr() As String
-        Dim dataSheetName As String
+        Dim datasetName As String
         Dim isMaster As Boolean
 
         dataFileName = dr("DBLocation").ToString
@@ -41,8 +41,8 @@ Partial Public Class mdleDataAccess
                 tableName = CStr(dr("TableName"))
             End If
         End If
-        dataSheetName = ""
-        If dr("DatasetName").GetType Is Type.GetType("System.String") Then dataSheetName = CStr(dr("DatasetName"))
+        datasetName = ""
+        If dr("DatasetName").GetType Is Type.GetType("System.String") Then datasetName = CStr(dr("DatasetName"))
         isMaster = False
         If dr("IsMaster").GetType Is Type.GetType("System.Boolean") Then
             isMaster = CBool(dr("IsMaster"))
@@ -58,7 +58,7 @@ Partial Public Class mdleDataAccess
                     Return -1
                 End If
                 ' A non-zero (True) result from connectToAccess means failure.
-                If connectToAccess(dataFileName, tableName, True, False, isMaster, dataSheetName, True, "") Then
+                If connectToAccess(dataFileName, tableName, True, False, isMaster, datasetName, True, "") Then
                     Return -1
                 End If
             Case "xls"
@@ -68,7 +68,7 @@ Partial Public Class mdleDataAccess
                     logError("Cannot retrieve data from Excel DB without Worksheet name")
                     Return -1
                 End If
-                If connectToExcel(dataFileName, tableName, True, False, isMaster, dataSheetName, True) Then
+                If connectToExcel(dataFileName, tableName, True, False, isMaster, datasetName, True) Then
                     Return -1
                 End If
             Case Else
@@ -76,18 +76,14 @@ Partial Public Class mdleDataAccess
                 Dim useISAM As Boolean
                 Dim delim As Char
                 Dim colHeadersPresent As Boolean
-                Dim detectDelimiter As Boolean
-                Dim delim2 As Char
-                Dim delim3 As Char
-                Dim delim4 As Char
-                Dim delim5 As Char
+                Dim acceptChangesDuringFill As Boolean
                 Dim colDelimiters() As Char
 
-                Dim numRowsFound As Integer
+                Dim numRowsToRead As Integer
                 Dim numRowsFoundSet As Boolean
-                Dim numDataRows As Integer
-                Dim specificPrecisionSet As Boolean
-                Dim stripOutSpaces As Boolean
+                Dim numFields As Integer
+                Dim updateProjectDefinition As Boolean
+                Dim skipSchemaSetup As Boolean
                 Dim precision As Integer
                 Dim numRowsToSkip As Integer
 
@@ -95,21 +91,17 @@ Partial Public Class mdleDataAccess
                 dbType = DBTypeEnum.NS_MATRIX
                 useISAM = True
                 delim = ","
-                delim2 = Chr(0)
-                delim3 = Chr(0)
-                delim4 = Chr(0)
-                delim5 = Chr(0)
                 colDelimiters = New Char() {","}
                 numRowsToSkip = 0
                 ' These defaults apply to any field the row leaves DBNull.
-                numRowsFound = -1
+                numRowsToRead = -1
                 numRowsFoundSet = True
-                numDataRows = -1
+                numFields = -1
                 colHeadersPresent = True
-                detectDelimiter = True
-                specificPrecisionSet = False
+                acceptChangesDuringFill = True
+                updateProjectDefinition = False
                 precision = 5
-                stripOutSpaces = True
+                skipSchemaSetup = True
 
                 If dr("DataFileIsNSCSV").GetType Is Type.GetType("System.Boolean") Then
                     If dr("DataFileIsNSCSV") = True Then
@@ -121,27 +113,23 @@ Partial Public Class mdleDataAccess
                     colDelimiters(0) = delim
                 End If
                 If dr("delimiter2").GetType Is Type.GetType("System.Char") Then
-                    delim2 = dr("delimiter2")
                     ' This grows the array by one and fills the new last slot. For example, {","}
                     ' with delimiter2 ";" becomes {",", ";"}. Slot 0 keeps "," when delimiter1 is
                     ' absent.
                     ReDim Preserve colDelimiters(colDelimiters.Length)
-                    colDelimiters(colDelimiters.Length - 1) = delim2
+                    colDelimiters(colDelimiters.Length - 1) = CChar(dr("delimiter2"))
                 End If
                 If dr("delimiter3").GetType Is Type.GetType("System.Char") Then
-                    delim3 = dr("delimiter3")
                     ReDim Preserve colDelimiters(colDelimiters.Length)
-                    colDelimiters(colDelimiters.Length - 1) = delim3
+                    colDelimiters(colDelimiters.Length - 1) = CChar(dr("delimiter3"))
                 End If
                 If dr("delimiter4").GetType Is Type.GetType("System.Char") Then
-                    delim4 = dr("delimiter4")
                     ReDim Preserve colDelimiters(colDelimiters.Length)
-                    colDelimiters(colDelimiters.Length - 1) = delim4
+                    colDelimiters(colDelimiters.Length - 1) = CChar(dr("delimiter4"))
                 End If
                 If dr("delimiter5").GetType Is Type.GetType("System.Char") Then
-                    delim5 = dr("delimiter5")
                     ReDim Preserve colDelimiters(colDelimiters.Length)
-                    colDelimiters(colDelimiters.Length - 1) = delim5
+                    colDelimiters(colDelimiters.Length - 1) = CChar(dr("delimiter5"))
                 End If
 
                 ' The ISAM text driver takes a single delimiter, so more than one delimiter means
@@ -162,9 +150,10 @@ Partial Public Class mdleDataAccess
 
                 ' params(0) must be a Boolean or the import fails. The meaning of the later slots
                 ' depends on the path. On the ISAM path they are 1 header flag, 2 delimiter, 3
-                ' detect delimiter, 4 isMaster, 5 precision flag. On the delimited path they are 1
-                ' delimiter, 2 numRowsFoundSet, 3 rows to skip, 4 rows found, 5 data rows, 6
-                ' isMaster, 7 precision flag. A slot of the wrong type is ignored.
+                ' acceptChangesDuringFill, 4 isMaster, 5 updateProjectDefinition. On the delimited
+                ' path they are 1 delimiter, 2 numRowsFoundSet, 3 rows to skip, 4 numRowsToRead, 5
+                ' numFields, 6 isMaster, 7 updateProjectDefinition. A slot of the wrong type is
+                ' ignored.
                 If Not params Is Nothing Then
                     If params(0).GetType Is Type.GetType("System.Boolean") Then
                         useISAM = CBool(params(0))
@@ -189,7 +178,7 @@ Partial Public Class mdleDataAccess
                                 End If
                                 If params.Length > 3 Then
                                     If params(3).GetType Is Type.GetType("System.Boolean") Then
-                                        detectDelimiter = params(3)
+                                        acceptChangesDuringFill = params(3)
                                     End If
                                     If params.Length > 4 Then
                                         If params(4).GetType Is Type.GetType("System.Boolean") Then
@@ -197,7 +186,7 @@ Partial Public Class mdleDataAccess
                                         End If
                                         If params.Length > 5 Then
                                             If params(5).GetType Is Type.GetType("System.Boolean") Then
-                                                specificPrecisionSet = params(5)
+                                                updateProjectDefinition = params(5)
                                             End If
                                         End If
                                     End If
@@ -205,8 +194,9 @@ Partial Public Class mdleDataAccess
                             End If
                         End If
                     End If
-                    ' Spaces are always stripped on both text paths.
-                    If convertTextFileToDataSetUsingISAM(dataFileName, colHeadersPresent, delim, detectDelimiter, isMaster, specificPrecisionSet, precision, dataSheetName, stripOutSpaces, True) <> 0 Then Return -1
+                    ' skipSchemaSetup is always True on both text paths, so the existing table is
+                    ' filled without being cleared or added again.
+                    If convertTextFileToDataSetUsingISAM(dataFileName, colHeadersPresent, delim, acceptChangesDuringFill, isMaster, updateProjectDefinition, precision, datasetName, skipSchemaSetup, True) <> 0 Then Return -1
                 Else
                     If Not params Is Nothing Then
                         If params.Length > 1 Then
@@ -223,11 +213,11 @@ Partial Public Class mdleDataAccess
                                     End If
                                     If params.Length > 4 Then
                                         If params(4).GetType Is Type.GetType("System.Int32") Then
-                                            numRowsFound = params(4)
+                                            numRowsToRead = params(4)
                                         End If
                                         If params.Length > 5 Then
                                             If params(5).GetType Is Type.GetType("System.Int32") Then
-                                                numDataRows = params(5)
+                                                numFields = params(5)
                                             End If
                                             If params.Length > 6 Then
                                                 If params(6).GetType Is Type.GetType("System.Boolean") Then
@@ -235,7 +225,7 @@ Partial Public Class mdleDataAccess
                                                 End If
                                                 If params.Length > 7 Then
                                                     If params(7).GetType Is Type.GetType("System.Boolean") Then
-                                                        specificPrecisionSet = params(7)
+                                                        updateProjectDefinition = params(7)
                                                     End If
                                                 End If
                                             End If
@@ -245,7 +235,7 @@ Partial Public Class mdleDataAccess
                             End If
                         End If
                     End If
-                    If convertTextFileToDataSet(dataFileName, colDelimiters, colHeadersPresent, numRowsToSkip, numRowsFound, numDataRows, isMaster, specificPrecisionSet, dataSheetName, stripOutSpaces, True, False, False) <> 0 Then Return -1
+                    If convertTextFileToDataSet(dataFileName, colDelimiters, colHeadersPresent, numRowsToSkip, numRowsToRead, numFields, isMaster, updateProjectDefinition, datasetName, skipSchemaSetup, True, False, False) <> 0 Then Return -1
                 End If
         End Select
         Return 0
@@ -406,40 +396,40 @@ Partial Public Class mdleDataAccess
             Return -1
         End If
         'insert cols
-        Dim sqlstringInsertCommand As String
-        sqlstringInsertCommand = ""
+        Dim headerLine As String
+        headerLine = ""
 
         Try
             With myCommand
                 .Connection = myConnection
                 .CommandText = insertCmd
                 .CommandType = CommandType.Text
-                Dim [ctype] As String
+                Dim colType As String
                 Dim tmpParamName As String
                 For i = 0 To colNamesToInsert.Length - 1
                     tmpParamName = "@" & colNamesToInsert(i)
-                    [ctype] = colTypesToInsert(i).ToLower
+                    colType = colTypesToInsert(i).ToLower
                     ' "string" maps to VarChar(200), "boolean" to Boolean, "integer" to Integer,
                     ' and anything else to Double. Each parameter's source column is the column
                     ' name, so the adapter takes its values from each row.
-                    If [ctype] = "string" Then
+                    If colType = "string" Then
                         myCommand.Parameters.Add(tmpParamName, OleDb.OleDbType.VarChar, 200, colNamesToInsert(i))
                     Else
-                        If [ctype] = "boolean" Then
+                        If colType = "boolean" Then
                             myCommand.Parameters.Add(tmpParamName, OleDb.OleDbType.Boolean, 1, colNamesToInsert(i))
                         Else
-                            If [ctype] = "integer" Then
+                            If colType = "integer" Then
                                 myCommand.Parameters.Add(tmpParamName, OleDb.OleDbType.Integer, 5, colNamesToInsert(i))
                             Else
                                 myCommand.Parameters.Add(tmpParamName, OleDb.OleDbType.Double, 5, colNamesToInsert(i))
                             End If
                         End If
                     End If
-                    sqlstringInsertCommand &= colNamesToInsert(i) & ","
+                    headerLine &= colNamesToInsert(i) & ","
                 Next
                 ' This drops the trailing comma, so "A,B," becomes "A,B". With no columns the
                 ' length goes negative and Left throws. The Catch then returns -1.
-                sqlstringInsertCommand = Left(sqlstringInsertCommand, sqlstringInsertCommand.Length - 1)
+                headerLine = Left(headerLine, headerLine.Length - 1)
 
                 myDataAdapter.InsertCommand = myCommand
             End With
@@ -458,7 +448,7 @@ Partial Public Class mdleDataAccess
 
         ' The file's first line is the comma-joined column names, which is the header row the text
         ' driver reads.
-        sw.WriteLine(sqlstringInsertCommand)
+        sw.WriteLine(headerLine)
 
         ' Close the StreamWriter
         sw.Close()
@@ -506,7 +496,7 @@ Partial Public Class mdleDataAccess
         ' params holds column names of the project info table, and params2 holds the matching
         ' values at the same index.
         params = New String() {"DatasetName", "DBLocation", "numColumns", "numRows", "delimiter1", "precision", "columnNamesArePresent", "numRowsToSkip", "saved"}
-        params2 = New Object() {datasetTableName, filepath, colNamesToInsert.Length, dt2.Rows.Count, ",", numberOfPrecisionDigits, Boolean.Parse("True"), 0, Boolean.Parse("True")}
+        params2 = New Object() {datasetTableName, filepath, colNamesToInsert.Length, dt2.Rows.Count, ",", numberOfPrecisionDigits, True, 0, True}
 
         'update the projectinfo table
         If updateProjectInfoTable(params2, params, False) Then
@@ -578,9 +568,6 @@ Partial Public Class mdleDataAccess
         ' a negative length.
         colHeadersStr = Left(colHeadersStr, colHeadersStr.Length - 1)
 
-        'grab the column info and write to the first line in the file
-        tmpStr = colHeadersStr & vbLf
-
         tmpStr = ""
 
         'Create a file to write to.
@@ -622,7 +609,7 @@ Partial Public Class mdleDataAccess
 
         params = New String() {"DatasetName", "DBLocation", "numColumns", "numRows", "delimiter1", "columnNamesArePresent", "numRowsToSkip", "saved"}
         ' numRows counts data rows only; the header line is not included, and no line is skipped.
-        params2 = New Object() {datasetTableName, filepath, dt.Columns.Count, dt.Rows.Count, delim, Boolean.Parse("True"), 0, Boolean.Parse("True")}
+        params2 = New Object() {datasetTableName, filepath, dt.Columns.Count, dt.Rows.Count, delim, True, 0, True}
 
         'update the projectinfo table
         If updateProjectInfoTable(params2, params, False) Then
@@ -689,26 +676,26 @@ Partial Public Class mdleDataAccess
         Else
             sqlcommand &= "INSERT INTO [" & tableName & "] ("
         End If
-        Dim sqlColDefs As String
+        Dim valuesClause As String
         Dim j As Integer
 
-        sqlColDefs = " VALUES ("
+        valuesClause = " VALUES ("
         Try
             For j = 0 To masterDataset.Tables(tableName).Columns.Count - 1
                 sqlcommand &= masterDataset.Tables(tableName).Columns(j).ColumnName
-                sqlColDefs &= "@" & masterDataset.Tables(tableName).Columns(j).ColumnName
+                valuesClause &= "@" & masterDataset.Tables(tableName).Columns(j).ColumnName
 
                 If j <> (masterDataset.Tables(tableName).Columns.Count - 1) Then
                     sqlcommand &= ", "
-                    sqlColDefs &= ", "
+                    valuesClause &= ", "
                 End If
             Next
 
             sqlcommand &= ")"
 
-            sqlColDefs &= ")"
+            valuesClause &= ")"
 
-            sqlcommand &= sqlColDefs
+            sqlcommand &= valuesClause
         Catch ex As Exception
             logError(ex.ToString)
             Return -1

@@ -1,6 +1,6 @@
 Imports System.Collections.Generic
 Imports System.IO
-Imports System.Data.common
+Imports System.Data.Common
 Imports System.Data
 Imports System.Data.OleDb
 
@@ -63,7 +63,7 @@ Public Shared Function addMovingAverageColumn(ByVal columnIndex As Int32, ByVal 
     Dim metaDataKey() As String = {"DatasetName", "DBLocation", "numColumns", _
      "saved"}
     Dim metaDataValue() As Object = {datasetName, "", masterDataset.Tables(datasetName).Columns.Count, _
-     Boolean.Parse("False")}
+     False}
     updateProjectInfoTable(metaDataValue, metaDataKey, False)
 
     'add the name of the added column to the set of column names
@@ -72,19 +72,14 @@ Public Shared Function addMovingAverageColumn(ByVal columnIndex As Int32, ByVal 
 
     num_of_columns = masterDataset.Tables(datasetName).Columns.Count
 
-    Dim keepPositions() As String = {MAcolName}
-    Dim NSTable As DataTable = NSDataset
-    Dim res As Int32 = addRecordsToColDefTable(NSTable, Nothing, True, keepPositions)
-    Return res
+    Return addRecordsToColDefTable(NSDataset, Nothing, True, New String() {MAcolName})
 
     'clean up if error occurs
-    If 1 = 0 Then
 Cleanup:
-        NSDataset.Columns.Remove(MAColumn)
-        MAColumn.Dispose()
-        mdleErrorHandling.logError("Processing aborted on user request")
-        Return -1
-    End If
+    NSDataset.Columns.Remove(MAColumn)
+    MAColumn.Dispose()
+    mdleErrorHandling.logError("Processing aborted on user request")
+    Return -1
 End Function
  
 
@@ -160,7 +155,7 @@ Public Shared Function addRandomizeRowsTable(Optional ByVal datasetName As Strin
      "saved"}
     Dim metaDataValue() As Object = {newDatasetName, datasetName, "RandomizeRows", _
      destinationTable.Columns.Count, destinationTable.Rows.Count, _
-     Boolean.Parse("False")}
+     False}
     updateProjectInfoTable(metaDataValue, metaDataKey, True)
     ' The column-definition table is created only if it does not exist yet. After that the new
     ' table's columns are added to it.
@@ -170,15 +165,13 @@ Public Shared Function addRandomizeRowsTable(Optional ByVal datasetName As Strin
     Return addRecordsToColDefTable(masterDataset.Tables(newDatasetName), Nothing, False, Nothing)
 
     'clean up if error occurs
-    If 1 = 0 Then
 Cleanup:
-        ' The destination table has not been added to masterDataset at this point, so disposing it
-        ' leaves the collection unchanged.
-        destinationTable.Dispose()
-        mdleErrorHandling.logError("Processing aborted on user request")
-        If raiseEvents Then RaiseEvent Finished()
-        Return -1
-    End If
+    ' The destination table has not been added to masterDataset at this point, so disposing it
+    ' leaves the collection unchanged.
+    destinationTable.Dispose()
+    mdleErrorHandling.logError("Processing aborted on user request")
+    If raiseEvents Then RaiseEvent Finished()
+    Return -1
 End Function
 
 Public Shared Function addSampleTable(ByVal sampleEvery As Int32, Optional ByVal datasetName As String = "", _
@@ -253,7 +246,7 @@ Public Shared Function addSampleTable(ByVal sampleEvery As Int32, Optional ByVal
      "saved"}
     Dim metaDataValue() As Object = {newDatasetName, datasetName, "Sample Every " & sampleEvery, _
      destinationTable.Columns.Count, destinationTable.Rows.Count, _
-     Boolean.Parse("False")}
+     False}
     updateProjectInfoTable(metaDataValue, metaDataKey, True)
     If Not (masterDataset.Tables.IndexOf("NSDatasetsColDef") <> -1) Then
         createDatasetColumnInfoTable(newDatasetName)
@@ -261,13 +254,11 @@ Public Shared Function addSampleTable(ByVal sampleEvery As Int32, Optional ByVal
     Return addRecordsToColDefTable(masterDataset.Tables(newDatasetName), Nothing, False, Nothing)
 
     'clean up if error occurs
-    If 1 = 0 Then
 Cleanup:
-        masterDataset.Tables.Remove(destinationTable)
-        destinationTable.Dispose()
-        If raiseEvents Then RaiseEvent Finished()
-        Return -1
-    End If
+    masterDataset.Tables.Remove(destinationTable)
+    destinationTable.Dispose()
+    If raiseEvents Then RaiseEvent Finished()
+    Return -1
 End Function
 
 ''' <summary>
@@ -317,7 +308,7 @@ Public Shared Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optio
     If raiseEvents Then RaiseEvent StartProcessing()
     ' Create or open the file. 
     colName = sourceTable.Columns(colIndex).ColumnName
-    Dim returnCode As Int32
+    Dim numNewColumns As Int32
     sw = File.AppendText(tempFileN)
     sw.WriteLine(sourceTable.Columns(colIndex).ColumnName)
     For i = 0 To sourceTable.Rows.Count - 1
@@ -325,7 +316,7 @@ Public Shared Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optio
     Next
     sw.Close()
     If raiseEvents Then RaiseEvent Status(10, "")
-    returnCode = translateSymbols(tempFileN, _
+    numNewColumns = translateSymbols(tempFileN, _
      sourceTable.Rows.Count)
 
     ' The input file is deleted as soon as the native call returns. Only the ".translated" file is
@@ -387,13 +378,13 @@ Public Shared Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optio
     Dim types(headers.GetLength(0) - 1) As String
     ' The native call's return value must equal the number of header fields. Both are then used as
     ' the count of new columns.
-    If headers.GetLength(0) <> returnCode Then
+    If headers.GetLength(0) <> numNewColumns Then
         If raiseEvents Then RaiseEvent Finished()
         Return -1
     End If
     Dim querySpliter() As Char = {ControlChars.Tab, " "}
     Dim colVal() As String
-    For i = 0 To returnCode - 1
+    For i = 0 To numNewColumns - 1
         sourceTable.Columns.Add(headers(i), Type.GetType("System.Int32"))
         types(i) = colType
     Next
@@ -405,10 +396,10 @@ Public Shared Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optio
         colVal = translatedInputs(i + 1).Split(querySpliter)
         colVal = removeNullRows(colVal)
         ' The new Int32 columns were appended last, so the translated values go into the last
-        ' returnCode slots of the row. For example, with 5 original columns and 3 new ones they
-        ' land at indexes 5 to 7.
+        ' numNewColumns slots of the row. For example, with 5 original columns and 3 new ones
+        ' they land at indexes 5 to 7.
         Array.Copy(colVal, 0, myRow, _
-         sourceTable.Columns.Count - returnCode, returnCode)
+         sourceTable.Columns.Count - numNewColumns, numNewColumns)
         sourceTable.Rows(i).ItemArray = myRow
         If raiseEvents Then
             If i Mod 500 = 0 Then
@@ -445,13 +436,13 @@ Public Shared Function addSymbolTranslatedColumns(ByVal colIndex As Int32, Optio
     rows(0).Table.AcceptChanges()
 
     Dim metaDataKey() As String = {"DatasetName", "DBLocation", "numColumns", "saved"}
-    Dim metaDataValue() As Object = {tableName, "", sourceTable.Columns.Count, Boolean.Parse("False")}
+    Dim metaDataValue() As Object = {tableName, "", sourceTable.Columns.Count, False}
     updateProjectInfoTable(metaDataValue, metaDataKey, False)
 
     Return addRecordsToColDefTable(sourceTable, types, True, headers)
 
 Cleanup:
-    For i = 0 To returnCode - 1
+    For i = 0 To numNewColumns - 1
         sourceTable.Columns.Remove(headers(i))
     Next
     If raiseEvents Then RaiseEvent Finished()
@@ -504,7 +495,7 @@ Public Shared Function fillBlanksInDataTable(ByVal findWhat As Object, ByVal col
             max = CType(getColumnStats(colIndex, NS_COLSTATS.Max, TableName), Double)
             fillValue = max * Rnd()
     End Select
-    Dim atleastOneSymbolColumnChosen As Boolean
+    Dim isSymbolicColumn As Boolean
     Dim fillValueIsString As Boolean = fillType = NS_FILLBLANKS.UserDefinedValue AndAlso Not IsNumeric(fillValue)
     Dim NSDatasetColDef As DataTable = masterDataset.Tables("NSDatasetsColdef")
     Dim rows() As DataRow
@@ -514,13 +505,13 @@ Public Shared Function fillBlanksInDataTable(ByVal findWhat As Object, ByVal col
         mdleErrorHandling.logError("Cannot find column definition. Project might be corrupted.")
         Return -1
     End If
-    atleastOneSymbolColumnChosen = False
+    isSymbolicColumn = False
     ' A string user-defined value is allowed only when the column's type contains "symbolic".
     If InStr(rows(0).Item("colType").ToString.ToLower, "symbolic", CompareMethod.Text) <> 0 Then
-        atleastOneSymbolColumnChosen = True
+        isSymbolicColumn = True
     End If
 
-    If Not atleastOneSymbolColumnChosen And fillValueIsString Then
+    If Not isSymbolicColumn And fillValueIsString Then
         mdleErrorHandling.logError("Cannot fill string values in numeric columns")
         Return -1
     End If
@@ -575,16 +566,14 @@ Public Shared Function fillBlanksInDataTable(ByVal findWhat As Object, ByVal col
     ' After AcceptChanges the fills are committed, and a later RejectChanges cannot undo them.
     data.AcceptChanges()
     Dim metaDataKey() As String = {"DatasetName", "DBLocation", "saved"}
-    Dim metaDataValue() As Object = {data.TableName, "", Boolean.Parse("False")}
+    Dim metaDataValue() As Object = {data.TableName, "", False}
     updateProjectInfoTable(metaDataValue, metaDataKey, False)
     If raiseEvents Then RaiseEvent Finished()
     Return 0
 
     'clean up if error occurs
-    If 1 = 0 Then
 Cleanup:
-        data.RejectChanges()
-        Return -1
-    End If
+    data.RejectChanges()
+    Return -1
 End Function
 End Class

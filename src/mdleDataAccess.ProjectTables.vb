@@ -87,7 +87,7 @@ Partial Public Class mdleDataAccess
         For rowNum = 0 To numRowsToPartition - 1
 
             'randomRow is a random integer between 0 and the current number of rows in masterTable - 1
-            randomRow = CInt(Int((masterTable.Rows.Count - 1 - 0 + 1) * Rnd() + 0))
+            randomRow = CInt(Int(masterTable.Rows.Count * Rnd()))
 
             'Add the row to newTable
             newTable.Rows.Add(masterTable.Rows(randomRow).ItemArray)
@@ -104,8 +104,8 @@ Partial Public Class mdleDataAccess
                 ' 100 reports CInt(101 / 250 * 100) = 40.
                 If (rowNum Mod 100 = 0) Then
                     'Raise the status event every 100 rows
-                    Dim percentadone As Integer = CInt((rowNum + 1) / numRowsToPartition * 100)
-                    RaiseEvent Status(percentadone, "")
+                    Dim percentComplete As Integer = CInt((rowNum + 1) / numRowsToPartition * 100)
+                    RaiseEvent Status(percentComplete, "")
                 End If
                 'check if user has aborted processing
                 If (abortProcessing = True) Then
@@ -149,7 +149,7 @@ Partial Public Class mdleDataAccess
         'now that all data processing components are done, update the project information table i.e. NSDatsetsInfo (if project already exists)
 
         parameterArray = {"DatasetName", "IsMaster", "ChildOf", "PartitionedBy", "numColumns", "numRows", "DBLocation", "saved"}
-        colValues = {CObj(newDatasetName), CBool(False), masterTable.TableName, selectionType, newTable.Columns.Count, newTable.Rows.Count, CObj(""), CBool(False)}
+        colValues = {newDatasetName, False, masterTable.TableName, selectionType, newTable.Columns.Count, newTable.Rows.Count, "", False}
 
         ' The child's info row has to exist before addRecordsToColDefTable runs, because that
         ' function reads ChildOf from it. saved = False marks the project as changed.
@@ -157,7 +157,7 @@ Partial Public Class mdleDataAccess
 
         parameterArray = {"DatasetName", "numColumns", "numRows", "saved"}
         ' This is recorded after the rows leave the master, so numRows holds the reduced count.
-        colValues = {CObj(masterTable.TableName), CObj(masterTable.Columns.Count), CObj(masterTable.Rows.Count), CBool(False)}
+        colValues = {masterTable.TableName, masterTable.Columns.Count, masterTable.Rows.Count, False}
 
         'update master
         updateProjectInfoTable(colValues, parameterArray, False)
@@ -248,9 +248,9 @@ ProcessingAborted:
                     ' The status event fires when the absolute rowNum is a multiple of 100, but
                     ' the percentage counts from startRow. With startRow 50 and endRow 249, rowNum
                     ' 100 reports CInt(51 / 200 * 100) = 26.
-                    Dim percentadone As Integer = CInt((rowNum - startRow + 1) / (endRow - startRow + 1) * 100)
+                    Dim percentComplete As Integer = CInt((rowNum - startRow + 1) / (endRow - startRow + 1) * 100)
                     'Raise the status event every 100 rows
-                    RaiseEvent Status(percentadone, "")
+                    RaiseEvent Status(percentComplete, "")
                 End If
                 'check if user has aborted processing
                 If (abortProcessing = True) Then
@@ -295,14 +295,14 @@ ProcessingAborted:
 
         parameterArray = {"DatasetName", "IsMaster", "ChildOf", "PartitionedBy", "numColumns", "numRows", "DBLocation", "saved"}
 
-        colValues = {CObj(newDatasetName), CBool(False), CObj(masterTable.TableName), CObj(NS_PARTITIONDB_TYPES.ContiguousBlock), CObj(newTable.Columns.Count), CObj(newTable.Rows.Count), CObj(""), CBool(False)}
+        colValues = {newDatasetName, False, masterTable.TableName, NS_PARTITIONDB_TYPES.ContiguousBlock, newTable.Columns.Count, newTable.Rows.Count, "", False}
 
         'update child
         updateProjectInfoTable(colValues, parameterArray)
 
         parameterArray = {"DatasetName", "numColumns", "numRows", "saved"}
 
-        colValues = {CObj(masterTable.TableName), CObj(masterTable.Columns.Count), CObj(masterTable.Rows.Count), CBool(False)}
+        colValues = {masterTable.TableName, masterTable.Columns.Count, masterTable.Rows.Count, False}
 
         'update master
         updateProjectInfoTable(colValues, parameterArray, False)
@@ -401,6 +401,7 @@ ProcessingAborted:
         Dim infoTable As DataTable
         Dim colTable As DataTable
         Dim deleteRows() As DataRow
+        Dim infoRows() As DataRow
 
         Dim rowNum As Integer
 
@@ -432,15 +433,15 @@ ProcessingAborted:
         colTable.AcceptChanges()
 
         'adjust the numColumns reference in the project info table for the dataset from which the column was deleted
-        deleteRows = infoTable.Select("DatasetName='" & Replace(datasetName, "'", "''") & "'")
+        infoRows = infoTable.Select("DatasetName='" & Replace(datasetName, "'", "''") & "'")
 
-        If deleteRows.Length < 1 Then
+        If infoRows.Length < 1 Then
             logError("Cannot find dataset definition in the project. Project file could be corrupted.")
             Return -1
         End If
 
-        deleteRows(0)("numColumns") = masterDataset.Tables(datasetName).Columns.Count
-        deleteRows(0)("saved") = CBool(False)
+        infoRows(0)("numColumns") = masterDataset.Tables(datasetName).Columns.Count
+        infoRows(0)("saved") = False
 
         infoTable.AcceptChanges()
 
@@ -512,7 +513,7 @@ ProcessingAborted:
             Return -1
         End If
 
-        updateRows(0)("saved") = CBool(False)
+        updateRows(0)("saved") = False
 
         infoTable.AcceptChanges()
         colTable.AcceptChanges()
@@ -569,7 +570,6 @@ ProcessingAborted:
     Public Shared Function addRecordsToColDefTable(ByRef dt As DataTable, Optional ByRef colTypes As String() = Nothing, Optional ByVal addNewColumnsOnly As Boolean = False, Optional ByVal newColumnNames As String() = Nothing) As Integer
 
         Dim columnInfoTable As DataTable
-        Dim errString As String
         Dim row As DataRow
         Dim colNum As Integer
         Dim numCols As Integer
@@ -587,9 +587,7 @@ ProcessingAborted:
                 Return -1
             End If
         End If
-        errString = "NSDatasetsColdef"
-
-        columnInfoTable = masterDataset.Tables(errString)
+        columnInfoTable = masterDataset.Tables("NSDatasetsColdef")
 
         If Not colTypes Is Nothing Then
             If addNewColumnsOnly = False Then
@@ -640,9 +638,9 @@ ProcessingAborted:
             ' IsAddedColumn tells columns added later apart from the ones the dataset was created
             ' with.
             If (addNewColumnsOnly = True) Then
-                row("IsAddedColumn") = CBool(True)
+                row("IsAddedColumn") = True
             Else
-                row("IsAddedColumn") = CBool(False)
+                row("IsAddedColumn") = False
             End If
             columnInfoTable.Rows.Add(row)
 
@@ -717,7 +715,7 @@ ProcessingAborted:
     Private Shared Function updateDatasetInfo(ByVal datasetname As String, ByVal colNames() As Object, ByVal colvalues() As Object) As Integer
 
         Dim colInfoTable As DataTable
-        Dim colName() As Object
+        Dim values() As Object
         Dim i, j As Integer
 
         ' Each dataset's definitions are read from its own "<datasetname>_coldef" table.
@@ -729,9 +727,9 @@ ProcessingAborted:
             If colvalues(j).Length <> colInfoTable.Rows.Count Then
                 Return -1
             End If
-            colName = CType(colvalues(j), Object())
+            values = CType(colvalues(j), Object())
             For i = 0 To CInt(colvalues(j).Length) - 1
-                colInfoTable.Rows(i).Item(colNames(j)) = colName(i)
+                colInfoTable.Rows(i).Item(colNames(j)) = values(i)
             Next
         Next
 

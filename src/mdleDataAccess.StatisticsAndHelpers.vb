@@ -19,18 +19,18 @@ Partial Public Class mdleDataAccess
     ''' </summary>
     Public Shared Function getCorrelation(ByVal column1Index As Integer, ByVal column2Index As Integer, ByRef r As Single, Optional ByVal datasetName As String = "") As Integer
         Dim i As Integer
-        Dim totalElements As Integer
-        Dim s1 As Single
-        Dim s2 As Single
-        Dim s3 As Single
+        Dim columnCount As Integer
+        Dim stdDevProduct As Single
+        Dim sumSq1 As Single
+        Dim sumSq2 As Single
         Dim j As Integer
         Dim col1Avg As Double
         Dim col2Avg As Double
         Dim col1Data() As Object
         Dim col2Data() As Object
         Dim tempType As System.Type
-        Dim col1valAvg As Single
-        Dim col2valAvg As Single
+        Dim dev1 As Single
+        Dim dev2 As Single
         Dim tempSum As Single
         Dim nr As Integer
 
@@ -42,14 +42,14 @@ Partial Public Class mdleDataAccess
                 Exit Function
             End If
 
-            totalElements = masterDataset.Tables(datasetName).Columns.Count
+            columnCount = masterDataset.Tables(datasetName).Columns.Count
             nr = masterDataset.Tables(datasetName).Rows.Count()
         Else
-            totalElements = masterDataset.Tables(chosenDatasourceName).Columns.Count
+            columnCount = masterDataset.Tables(chosenDatasourceName).Columns.Count
             nr = masterDataset.Tables(chosenDatasourceName).Rows.Count()
         End If
 
-        If column1Index > totalElements - 1 Or column2Index > totalElements - 1 Then
+        If column1Index > columnCount - 1 Or column2Index > columnCount - 1 Then
             getCorrelation = -1
             Exit Function
         End If
@@ -88,17 +88,17 @@ Partial Public Class mdleDataAccess
         End If
 
         tempSum = 0
-        s2 = 0
-        s3 = 0
+        sumSq1 = 0
+        sumSq2 = 0
         ' Any cell that cannot be converted to a number, such as DBNull or text, throws inside the
         ' loop and fails the whole correlation with -1. The row is not skipped.
         Try
             For j = 0 To nr - 1
-                col1valAvg = col1Data(j) - col1Avg
-                col2valAvg = col2Data(j) - col2Avg
-                tempSum = tempSum + (col1valAvg * col2valAvg)
-                s2 = s2 + ((col1Data(j) - col1Avg) ^ 2)
-                s3 = s3 + ((col2Data(j) - col2Avg) ^ 2)
+                dev1 = col1Data(j) - col1Avg
+                dev2 = col2Data(j) - col2Avg
+                tempSum = tempSum + (dev1 * dev2)
+                sumSq1 = sumSq1 + ((col1Data(j) - col1Avg) ^ 2)
+                sumSq2 = sumSq2 + ((col2Data(j) - col2Avg) ^ 2)
             Next
         Catch ex As Exception
             logError(ex.ToString)
@@ -110,10 +110,10 @@ Partial Public Class mdleDataAccess
         ' to 1. For x = 1,2,3 and y = 2,4,6: covariance 4/3, deviations sqrt(2/3) and sqrt(8/3),
         ' product 4/3, so r = 1.
         tempSum = tempSum / nr
-        ' A constant column makes s1 zero. Floating-point division then yields NaN or infinity
-        ' rather than an exception.
-        s1 = Math.Sqrt(s2 / nr) * Math.Sqrt(s3 / nr)
-        r = Math.Round(tempSum / s1, 4)
+        ' A constant column makes stdDevProduct zero. Floating-point division then yields NaN or
+        ' infinity rather than an exception.
+        stdDevProduct = Math.Sqrt(sumSq1 / nr) * Math.Sqrt(sumSq2 / nr)
+        r = Math.Round(tempSum / stdDevProduct, 4)
 
         col1Data = Nothing
         col2Data = Nothing
@@ -232,12 +232,10 @@ Partial Public Class mdleDataAccess
     Public Shared Function checkColumnnamesForRepetition(ByVal colName As String, Optional ByVal tableName As String = "") As String
         Dim totalNumCols As Integer
         Dim aCol As String
-        Dim tempStr As String
-        Dim locInStr As Integer
+        Dim lastDigit As Integer
         Dim i As Integer
         Dim dt As DataTable
 
-        tempStr = ""
         Try
             If tableName = "" Then
                 dt = masterDataset.Tables(chosenDatasourceName)
@@ -258,15 +256,12 @@ Partial Public Class mdleDataAccess
                 ' Val of a non-digit last character is 0, so a name is only extended when it has
                 ' no trailing digit. A trailing 0 also counts as none, so "Temp10" becomes
                 ' "Temp101".
-                locInStr = Val(colName.Substring(colName.Length - 1, 1))
-                If locInStr = 0 Then
-                    tempStr = checkColumnnamesForRepetition(colName & CStr(locInStr + 1), tableName)
+                lastDigit = Val(colName.Substring(colName.Length - 1, 1))
+                If lastDigit = 0 Then
+                    Return checkColumnnamesForRepetition(colName & CStr(lastDigit + 1), tableName)
                 Else
-                    tempStr = checkColumnnamesForRepetition(colName.Substring(0, colName.Length - 1) & CStr(locInStr + 1), tableName)
+                    Return checkColumnnamesForRepetition(colName.Substring(0, colName.Length - 1) & CStr(lastDigit + 1), tableName)
                 End If
-
-                checkColumnnamesForRepetition = tempStr
-                Exit Function
             End If
 
         Next
@@ -489,27 +484,27 @@ Partial Public Class mdleDataAccess
         Dim dataTbl As DataTable
         Dim j As Integer
         Dim colName As String
-        Dim masterDSname As String
+        Dim datasetName As String
         Dim dcRows() As DataRow
         Dim tempTypeName As String
         Dim isMaster As Boolean
 
-        masterDSname = dr("DatasetName").ToString
+        datasetName = dr("DatasetName").ToString
         'First get the column definitions for this dataset
-        dcRows = masterDataset.Tables("NSDatasetsColDef").Select("DatasetName='" & Replace(masterDSname, "'", "''") & "'")
+        dcRows = masterDataset.Tables("NSDatasetsColDef").Select("DatasetName='" & Replace(datasetName, "'", "''") & "'")
 
         If dcRows.Length < 1 Then
-            logError("There are 0 columns found for " & masterDSname)
+            logError("There are 0 columns found for " & datasetName)
             setUpTableSchemaForDataImport = -1
             Exit Function
         End If
 
         'Now determine what kind of table to add.  Create a datatable to represent the datasource in the
         'collection of all datatables
-        If masterDataset.Tables.IndexOf(masterDSname) <> -1 Then
+        If masterDataset.Tables.IndexOf(datasetName) <> -1 Then
             If overwriteDataTableIfExists = True Then
-                masterDataset.Tables(masterDSname).Clear()
-                masterDataset.Tables.Remove(masterDSname)
+                masterDataset.Tables(datasetName).Clear()
+                masterDataset.Tables.Remove(datasetName)
             Else
                 logError("Dataset already exists")
                 setUpTableSchemaForDataImport = -1
@@ -517,7 +512,7 @@ Partial Public Class mdleDataAccess
             End If
         End If
 
-        dataTbl = masterDataset.Tables.Add(masterDSname)
+        dataTbl = masterDataset.Tables.Add(datasetName)
         isMaster = False
         ' IsMaster may be DBNull. Only a real Boolean is honoured, and anything else counts as not
         ' master.
@@ -526,7 +521,7 @@ Partial Public Class mdleDataAccess
         If isMaster = True Then
             ' The master dataset becomes the default for every function here that accepts an empty
             ' table name.
-            chosenDatasourceName = masterDSname
+            chosenDatasourceName = datasetName
         End If
 
         num_of_columns = dcRows.Length
@@ -722,7 +717,7 @@ Partial Public Class mdleDataAccess
         Dim currDcd() As DataRow
         Dim currCol() As DataRow
         Dim i As Integer
-        Dim origTableName As String
+        Dim parentDatasetName As String
         Dim tempTypeObj As Object
 
         If masterDataset.Tables.IndexOf(datasourceName) = -1 Then
@@ -756,9 +751,9 @@ Partial Public Class mdleDataAccess
             Exit Function
         End If
 
-        origTableName = ""
+        parentDatasetName = ""
         If Not currDsi(0)("ChildOf") Is DBNull.Value Then
-            origTableName = currDsi(0)("ChildOf")
+            parentDatasetName = currDsi(0)("ChildOf")
         End If
 
         currCol = dcd.Select("DatasetName='" & Replace(datasourceName, "'", "''") & "'")
@@ -770,15 +765,15 @@ Partial Public Class mdleDataAccess
 
         ReDim retArray(currCol.Length - 1)
 
-        If Not origTableName = "" Then
-            If masterDataset.Tables.IndexOf(origTableName) = -1 Then
-                logError("Cannot find dataset " & origTableName)
+        If Not parentDatasetName = "" Then
+            If masterDataset.Tables.IndexOf(parentDatasetName) = -1 Then
+                logError("Cannot find dataset " & parentDatasetName)
                 getColTypes = -1
                 Exit Function
             End If
 
             For i = 0 To currCol.Length - 1
-                currDcd = dcd.Select("DatasetName='" & Replace(origTableName, "'", "''") & "' AND colName='" & Replace(currCol(i)("colName").ToString, "'", "''") & "'")
+                currDcd = dcd.Select("DatasetName='" & Replace(parentDatasetName, "'", "''") & "' AND colName='" & Replace(currCol(i)("colName").ToString, "'", "''") & "'")
                 If currDcd.Length > 0 Then
                     ' Two parent definitions for one column name are treated as corrupt data, so
                     ' the function returns -1 rather than picking one.

@@ -12,12 +12,12 @@ Partial Public Class mdleDataAccess
                                          ByRef firstRowHasFieldNames As Boolean) As Integer
         'If numrowstoskip > 0 then the first few rows of the file(because of inconsistent delimiters)  must be skipped
         'Step 1: Generate the delimiter sets
-        Dim delimitersArr() As Char = New Char() {",", Chr(9), " ", ";"}
+        Dim delimitersArr() As Char = New Char() {",", ControlChars.Tab, " ", ";"}
         Dim delimitersSet() As Object
-        Dim i, result, j, rownumwithconsistentdelims As Integer
-        Dim foundDelims, fieldNamesExist As Boolean
+        Dim i, setCount, j, chosenSetIndex As Integer
+        Dim foundDelims, rowIsAllNumeric As Boolean
         Dim splitArr() As String
-        Dim ichar() As Char
+        Dim setChars() As Char
         Dim ds As DataSet
         Dim dtresults As DataTable
 
@@ -38,33 +38,33 @@ Partial Public Class mdleDataAccess
         'n is the number of different arrangements of the delimiters
         ReDim delimitersSet(0 To n - 1)
 
-        result = 0
+        setCount = 0
         For i = 0 To delimitersArr.Length - 1
             delimitersSet(i) = New Object() {delimitersArr(i)}
-            result = result + 1
+            setCount = setCount + 1
         Next
-        delimitersSet(result) = New Object() {delimitersArr(0), delimitersArr(1)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(0), delimitersArr(2)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(0), delimitersArr(3)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(1), delimitersArr(2)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(1), delimitersArr(3)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(2), delimitersArr(3)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(0), delimitersArr(1), delimitersArr(2)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(0), delimitersArr(1), delimitersArr(3)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(0), delimitersArr(2), delimitersArr(3)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(1), delimitersArr(2), delimitersArr(3)}
-        result = result + 1
-        delimitersSet(result) = New Object() {delimitersArr(0), delimitersArr(1), delimitersArr(2), delimitersArr(3)}
-        result = result + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(0), delimitersArr(1)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(0), delimitersArr(2)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(0), delimitersArr(3)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(1), delimitersArr(2)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(1), delimitersArr(3)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(2), delimitersArr(3)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(0), delimitersArr(1), delimitersArr(2)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(0), delimitersArr(1), delimitersArr(3)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(0), delimitersArr(2), delimitersArr(3)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(1), delimitersArr(2), delimitersArr(3)}
+        setCount = setCount + 1
+        delimitersSet(setCount) = New Object() {delimitersArr(0), delimitersArr(1), delimitersArr(2), delimitersArr(3)}
+        setCount = setCount + 1
 
         'Step 2: Split lines with each of these delimiters
 
@@ -82,10 +82,10 @@ Partial Public Class mdleDataAccess
             'For each row perform split opertion on each element of delimiter set. The output of the split operations
             'is undoubtedly an array of columns. The count of items in this array is what'll eventually serve as our criterion.
             For j = 0 To delimitersSet.Length - 1
-                ReDim ichar(0 To delimitersSet(j).Length - 1)
-                System.Array.Copy(delimitersSet(j), ichar, delimitersSet(j).Length)
+                ReDim setChars(0 To delimitersSet(j).Length - 1)
+                System.Array.Copy(delimitersSet(j), setChars, delimitersSet(j).Length)
 
-                dtresults.Rows(i)(j) = allRows(i).Split(ichar).Length
+                dtresults.Rows(i)(j) = allRows(i).Split(setChars).Length
             Next
         Next
 
@@ -100,9 +100,9 @@ Partial Public Class mdleDataAccess
         Next
 
         Dim foundrownum As Integer
-        Dim foundrow() As Integer
+        Dim zeroStdevSets() As Integer
         foundDelims = False
-        rownumwithconsistentdelims = -1
+        chosenSetIndex = -1
         numrowstoskip = 0
         Do
             'Add a column per delimiter set to the results table holding the standard deviation of its column counts
@@ -119,7 +119,7 @@ Partial Public Class mdleDataAccess
             'Also construct the summary to display to the user
             For i = 0 To dtanalysis.Columns.Count - 1
                 dtanalysis.Rows(0)(i) = dtresults.Rows(0)(CStr(i) & "_stdev")
-                summaryofrowanalysis = summaryofrowanalysis + (dtanalysis.Rows(0)(i) & Chr(9)) 'Add to the summary string buffer
+                summaryofrowanalysis = summaryofrowanalysis + (dtanalysis.Rows(0)(i) & ControlChars.Tab) 'Add to the summary string buffer
             Next
 
             'Remove the stdev column just added
@@ -129,13 +129,13 @@ Partial Public Class mdleDataAccess
 
             'Find the column name of rows which had a standard deviation of 0
             ' A single remaining line has no standard deviation (DBNull) and matches no set.
-            result = 0
-            foundrow = New Integer() {}
+            setCount = 0
+            zeroStdevSets = New Integer() {}
             For i = 0 To dtanalysis.Columns.Count - 1
                 If Not IsDBNull(dtanalysis.Rows(0)(i)) AndAlso dtanalysis.Rows(0)(i) = 0 Then
-                    ReDim Preserve foundrow(0 To result)
-                    foundrow(result) = i
-                    result = result + 1
+                    ReDim Preserve zeroStdevSets(0 To setCount)
+                    zeroStdevSets(setCount) = i
+                    setCount = setCount + 1
                 End If
             Next
 
@@ -145,9 +145,9 @@ Partial Public Class mdleDataAccess
             ' Set order is the tie-break. The first zero-deviation set that splits into more than
             ' one field wins, so single delimiters beat pairs, and comma beats tab, space and
             ' semicolon.
-            For i = 0 To foundrow.Length - 1
-                If dtresults.Rows(0)(foundrow(i)) > 1 Then
-                    rownumwithconsistentdelims = foundrow(i)
+            For i = 0 To zeroStdevSets.Length - 1
+                If dtresults.Rows(0)(zeroStdevSets(i)) > 1 Then
+                    chosenSetIndex = zeroStdevSets(i)
                     foundDelims = True
                     Exit For
                 End If
@@ -155,7 +155,7 @@ Partial Public Class mdleDataAccess
 
             'If no set of delimiters yielded a usable stdev of 0, then delete the first row of the results table.
             'This handles a tab delimited file where we keep getting blank lines at the top.
-            If rownumwithconsistentdelims = -1 Then
+            If chosenSetIndex = -1 Then
                 ' Dropping the top row and counting it in numrowstoskip lets leading lines with a
                 ' different field count be ignored. The analysis row is deleted too, so the next
                 ' pass finds its row at index 0 again. When only one row is left the loop stops
@@ -172,37 +172,37 @@ Partial Public Class mdleDataAccess
             End If
         Loop While foundDelims = False
 
-        If rownumwithconsistentdelims = -1 Then 'If no consistent delimiters are found
+        If chosenSetIndex = -1 Then 'If no consistent delimiters are found
             mdleErrorHandling.logError("Data file is either inconsistently delimited or has no data")
             Return -1
         End If
 
-        'Reverse map to find the delimiter (chars) for rownum withconsitent delims
-        ReDim ichar(0 To delimitersSet(rownumwithconsistentdelims).Length - 1)
-        System.Array.Copy(delimitersSet(rownumwithconsistentdelims), ichar, delimitersSet(rownumwithconsistentdelims).Length)
+        'Reverse map to find the delimiter (chars) for chosenSetIndex
+        ReDim setChars(0 To delimitersSet(chosenSetIndex).Length - 1)
+        System.Array.Copy(delimitersSet(chosenSetIndex), setChars, delimitersSet(chosenSetIndex).Length)
 
         'Now find the delimiter used to connect the row with the delimiters
-        delims = ichar
+        delims = setChars
         ' The chosen set is also kept in the shared delimiter field for later calls.
-        delimiter = ichar
+        delimiter = setChars
 
         'Use use the first non-empty line of the file that's delimited consistently to 
         'identify are its values are literals or actual field names
-        splitArr = rows(0 + numrowstoskip).Split(ichar)
+        splitArr = rows(0 + numrowstoskip).Split(setChars)
 
         ' A field counts as a name only if it is neither numeric nor empty. If every field is
         ' numeric or blank, the row is data and firstRowHasFieldNames is set False. Otherwise the
         ' caller's value is left as passed in.
-        fieldNamesExist = True
+        rowIsAllNumeric = True
         For i = 0 To splitArr.Length - 1
             If Not IsNumeric(splitArr(i)) Then
                 If StrComp(splitArr(i), "") Then
-                    fieldNamesExist = False
+                    rowIsAllNumeric = False
                     Exit For
                 End If
             End If
         Next
-        If (fieldNamesExist = True) Then
+        If (rowIsAllNumeric = True) Then
             firstRowHasFieldNames = False
         End If
         Return 0
@@ -228,7 +228,7 @@ Partial Public Class mdleDataAccess
 
     Public Shared Function getTextFileSchema( _
     ByVal fieldNamesExist As Boolean, _
-    ByVal columnNames As String, _
+    ByVal firstLine As String, _
     ByRef mydelimiter() As Char, _
     Optional ByVal numFields As Integer = -1, _
     Optional ByVal tableName As String = "", _
@@ -248,10 +248,9 @@ Partial Public Class mdleDataAccess
             tableName = chosenDatasourceName
         End If
 
-        fieldNameArr = columnNames.Split(mydelimiter)
+        fieldNameArr = firstLine.Split(mydelimiter)
         num_of_columns = fieldNameArr.Length
-        ' The columnNames parameter hides the shared field of the same name, so the field must be
-        ' reached through the class name.
+        ' The shared columnNames field gets one slot per field of firstLine.
         ReDim mdleDataAccess.columnNames(0 To fieldNameArr.GetLength(0) - 1)
 
         If (fieldNamesExist = True) Then
@@ -305,11 +304,11 @@ Partial Public Class mdleDataAccess
         'Reads a row and analyzes every column to find the data type of the column. (In case we're reading from a text file)
         Dim i As Integer
         Dim d As Single
-        Dim arlistTypesValues() As String
-        arlistTypesValues = datarow.Split(delimiter)
+        Dim fieldValues() As String
+        fieldValues = datarow.Split(delimiter)
         ' num_of_columns must already be set by getTextFileSchema. A row with a different field
         ' count is rejected before any type array is touched.
-        If arlistTypesValues.Length <> mdleDataAccess.num_of_columns Then
+        If fieldValues.Length <> mdleDataAccess.num_of_columns Then
             mdleErrorHandling.logError("Data file may be inconsistently delimited. Cannot open file")
             Return -1
         End If
@@ -326,7 +325,7 @@ Partial Public Class mdleDataAccess
         ' the function falls through and returns the default 0.
         For i = 0 To num_of_columns - 1
             Try
-                d = CSng(arlistTypesValues(i))
+                d = CSng(fieldValues(i))
                 columnTypes(i) = NSCOLTYPES.Input
                 columnTypesforISAM(i) = "Double"
             Catch ex As Exception
@@ -352,7 +351,7 @@ Partial Public Class mdleDataAccess
         Dim schemaLoc As String
         Dim delimLine As String
         Dim i As Integer
-        Dim fReader As FileStream
+        Dim readStream As FileStream
         Dim fstreamReader As StreamReader
         Dim fIsOpenAlready As Boolean
         Dim readString As String
@@ -367,10 +366,10 @@ Partial Public Class mdleDataAccess
         ' text is appended below it.
         If IO.File.Exists(schemaLoc) Then
             'If file exists, then read the entire schema and copy it.
-            fReader = New FileStream(schemaLoc, FileMode.Open, FileAccess.Read, FileShare.None)
-            fstreamReader = New StreamReader(fReader)
+            readStream = New FileStream(schemaLoc, FileMode.Open, FileAccess.Read, FileShare.None)
+            fstreamReader = New StreamReader(readStream)
             readString = fstreamReader.ReadToEnd
-            fReader.Close()
+            readStream.Close()
             fstreamReader.Close()
         End If
 
@@ -388,12 +387,12 @@ Partial Public Class mdleDataAccess
             mdleErrorHandling.logError(ex.ToString)
             Return -1
         End Try
-        Dim filePath As New StringBuilder()
-        filePath.Append("[")
-        filePath.Append(extractFileName(fileLoc, False, 0))
-        filePath.Append("]")
+        Dim sectionHeader As New StringBuilder()
+        sectionHeader.Append("[")
+        sectionHeader.Append(extractFileName(fileLoc, False, 0))
+        sectionHeader.Append("]")
         'Now Write the ColNameHeader Line
-        fstreamWriter.WriteLine(filePath)
+        fstreamWriter.WriteLine(sectionHeader)
         If fieldNamesExist = True Then
             fstreamWriter.WriteLine("ColNameHeader=True") 'If first column consists of field names
         Else
@@ -404,7 +403,7 @@ Partial Public Class mdleDataAccess
         Select Case delim
             Case Chr(44)
                 delimLine = "Format=CSVDelimited"
-            Case Chr(9) 'Tab delimited
+            Case ControlChars.Tab 'Tab delimited
                 delimLine = "Format=TabDelimited"
             Case Else
                 delimLine = "Format=Delimited(" & delim & ")"
@@ -506,12 +505,10 @@ Partial Public Class mdleDataAccess
     End Function
     Public Overloads Shared Function findDataTable(ByVal tableName As String) As Integer
         ' Returns the position of the first table whose name equals tableName, or -1.
-        Dim tableList(0 To masterDataset.Tables.Count) As String
         Dim i As Integer
 
         For i = 0 To masterDataset.Tables.Count - 1
-            tableList(i) = masterDataset.Tables(i).TableName
-            If tableName = tableList(i) Then
+            If tableName = masterDataset.Tables(i).TableName Then
                 Return i
             End If
         Next

@@ -8,7 +8,7 @@ Partial Public Class mdleDataAccess
     Public Delegate Sub StartProcessingEventHandler()
     Public Delegate Sub StatusEventHandler(ByVal percentdone As Double, ByVal message As String)
 
-    Public Enum ISAMChracterSets As Integer
+    Public Enum ISAMCharacterSets As Integer
         _ANSI = 0
         OEM = 1
     End Enum
@@ -137,8 +137,7 @@ Partial Public Class mdleDataAccess
 
         getTextFileSchema(True, firstLine, delimiter, -1, "", False)
 
-        Dim mySQLCommand As String = getSQLCommand("access", chosenDatasourceName)
-        myCommand.CommandText = mySQLCommand
+        myCommand.CommandText = getSQLCommand("access", chosenDatasourceName)
 
         myDataAdapter.SelectCommand = myCommand
         Try

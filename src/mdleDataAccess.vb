@@ -67,8 +67,6 @@ Partial Public Class mdleDataAccess
 
         Dim dbnameSplit() As String
         Dim dbExtension As String
-        Dim tempDatabaseType As NSDBTypes
-        Dim mydb As String
 
         extractFileName(dbLocation, True, 0)
 
@@ -77,9 +75,8 @@ Partial Public Class mdleDataAccess
         ' through to TextFile.
         dbnameSplit = chosenDatasourceName.Split(".")
         dbExtension = dbnameSplit(UBound(dbnameSplit)).ToLower
-        mydb = dbExtension.ToLower
 
-        Select Case mydb
+        Select Case dbExtension
             Case "mdb"
                 databaseType = NSDBTypes.Access
 
@@ -255,7 +252,7 @@ Partial Public Class mdleDataAccess
         If updateProjectDefinition Then
             ' Values and column names are matched by index, ten each, so both arrays must change
             ' together. ChildOf is Nothing and PartitionedBy is DBNull.
-            ret = updateProjectInfoTable(New Object() {datasetName, setAsMaster, dbLocation, tableName, Nothing, DBNull.Value, masterDataset.Tables(datasetName).Columns.Count, masterDataset.Tables(datasetName).Rows.Count, Boolean.Parse("True"), Boolean.Parse("True")}, New String() {"DatasetName", "IsMaster", "DBLocation", "TableName", "ChildOf", "PartitionedBy", "numColumns", "numRows", "columnNamesArePresent", "saved"}, True)
+            ret = updateProjectInfoTable(New Object() {datasetName, setAsMaster, dbLocation, tableName, Nothing, DBNull.Value, masterDataset.Tables(datasetName).Columns.Count, masterDataset.Tables(datasetName).Rows.Count, True, True}, New String() {"DatasetName", "IsMaster", "DBLocation", "TableName", "ChildOf", "PartitionedBy", "numColumns", "numRows", "columnNamesArePresent", "saved"}, True)
             If (ret <> 0) Then
                 Return -1
             End If
@@ -344,7 +341,7 @@ Partial Public Class mdleDataAccess
         dbIsFull = True
 
         If updateProjectDefinition Then
-            If (updateProjectInfoTable(New Object() {datasetName, setAsMaster, dbLocation, tableName, Nothing, DBNull.Value, masterDataset.Tables(datasetName).Columns.Count, masterDataset.Tables(datasetName).Rows.Count, Boolean.Parse("True"), Boolean.Parse("True")}, New String() {"DatasetName", "IsMaster", "DBLocation", "TableName", "ChildOf", "PartitionedBy", "numColumns", "numRows", "columnNamesArePresent", "saved"}, True)) <> 0 Then
+            If (updateProjectInfoTable(New Object() {datasetName, setAsMaster, dbLocation, tableName, Nothing, DBNull.Value, masterDataset.Tables(datasetName).Columns.Count, masterDataset.Tables(datasetName).Rows.Count, True, True}, New String() {"DatasetName", "IsMaster", "DBLocation", "TableName", "ChildOf", "PartitionedBy", "numColumns", "numRows", "columnNamesArePresent", "saved"}, True)) <> 0 Then
                 Return -1
             End If
 
@@ -503,7 +500,7 @@ Partial Public Class mdleDataAccess
             values(3) = masterDataset.Tables(datasetName).Columns.Count
             values(4) = masterDataset.Tables(datasetName).Rows.Count
             values(5) = fieldNamesExist
-            values(6) = Boolean.Parse("True")
+            values(6) = True
 
             ' Each delimiter is stored under its own numbered column. For example, "," and ";"
             ' become delimiter1 = "," and delimiter2 = ";". No TableName is stored for text files.
@@ -641,7 +638,7 @@ Partial Public Class mdleDataAccess
         If updateProjectDefinition Then
             ' Text loaded through the driver is recorded with saved False and with its precision,
             ' unlike the other loaders, which record True.
-            If (updateProjectInfoTable(New Object() {datasetName, setAsMaster, filepath, Nothing, DBNull.Value, masterDataset.Tables(datasetName).Columns.Count, masterDataset.Tables(datasetName).Rows.Count, delim, columnNamesArePresent, numberOfPrecisionDigits, Boolean.Parse("False")}, New String() {"DatasetName", "IsMaster", "DBLocation", "ChildOf", "PartitionedBy", "numColumns", "numRows", "delimiter1", "columnNamesArePresent", "precision", "saved"}, True)) <> 0 Then
+            If (updateProjectInfoTable(New Object() {datasetName, setAsMaster, filepath, Nothing, DBNull.Value, masterDataset.Tables(datasetName).Columns.Count, masterDataset.Tables(datasetName).Rows.Count, delim, columnNamesArePresent, numberOfPrecisionDigits, False}, New String() {"DatasetName", "IsMaster", "DBLocation", "ChildOf", "PartitionedBy", "numColumns", "numRows", "delimiter1", "columnNamesArePresent", "precision", "saved"}, True)) <> 0 Then
                 Return -1
             End If
 

@@ -22,7 +22,4 @@ Public Class mdleErrorHandling
         End Select
 
     End Function
-    Private Sub myCodeDump()
-
-    End Sub
 End Class

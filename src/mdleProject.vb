@@ -6,10 +6,10 @@ Public Class mdleProject
     ''' <summary>
     ''' Returns 0 on success; on failure logs the exception and returns -1.
     ''' </summary>
-    Public Shared Function addProjectInstance(ByRef showdataForm As frmProject) As Int32
+    Public Shared Function addProjectInstance(ByRef projectForm As frmProject) As Int32
         Try
             ReDim Preserve fProjectInstances(fProjectInstances.Length)
-            fProjectInstances(UBound(fProjectInstances)) = showdataForm
+            fProjectInstances(UBound(fProjectInstances)) = projectForm
         Catch ex As Exception
             mdleErrorHandling.logError(ex.ToString)
             Return -1
