@@ -25,8 +25,7 @@ Public Class frmChooseDatasource
             MsgBox("Please select one of the datasources listed in the drop down box before clicking OK")
             Exit Sub
         End If
-        Dim nSource As String = databaseLocation
-        extractFileName(nSource, True, 0)
+        extractFileName(databaseLocation, True, 0)
         ' The last dot-separated part, lower-cased, chooses the import path; "Site.Data.MDB" gives
         ' "mdb".
         Dim nameParts() As String = chosenDatasourceName.Split("."c)

@@ -67,10 +67,10 @@ Public Class frmTextFileFormatting
       fProject.fWait.BringToFront()
       fProject.fWait.Refresh()
 
-      Dim suc As Boolean = True
+      Dim firstRowHasNames As Boolean = True
 
-      ' suc goes in as True; its value after the call sets the field-names checkbox.
-      If convertTextFileToDataSet(filepath, delimiter, suc, numRowsToSkip, numberOfRowsToRead, -1, False, False, tempDSName, False, False, True, True) <> 0 Then
+      ' firstRowHasNames goes in as True; its value after the call sets the field-names checkbox.
+      If convertTextFileToDataSet(filepath, delimiter, firstRowHasNames, numRowsToSkip, numberOfRowsToRead, -1, False, False, tempDSName, False, False, True, True) <> 0 Then
          fProject.fWait.Hide()
          Me.Close()
          Return -1
@@ -127,7 +127,7 @@ Public Class frmTextFileFormatting
 
             Case Chr(44)
                cbComma.Checked = True
-            Case Chr(9)
+            Case ControlChars.Tab
                cbTab.Checked = True
             Case Chr(32)
                cbSpace.Checked = True
@@ -135,7 +135,7 @@ Public Class frmTextFileFormatting
                cbSemicolon.Checked = True
          End Select
       Next
-      cbFirstRowFieldNames.Checked = suc
+      cbFirstRowFieldNames.Checked = firstRowHasNames
       ' If this value differs from the current one, ValueChanged fires here and reparses the file
       ' during setup, with the delimiters and header flag the boxes above now show.
       nudLinesToSkip.Value = numRowsToSkip
@@ -258,7 +258,7 @@ Public Class frmTextFileFormatting
       End If
       If cbTab.Checked Then
          ReDim Preserve delimiter(i)
-         delimiter(i) = Chr(9)
+         delimiter(i) = ControlChars.Tab
          i = i + 1
       End If
       If cbSemicolon.Checked Then
@@ -369,8 +369,8 @@ Public Class frmTextFileFormatting
       Else
          ' dataset label
          txtDatasetLabel.Text = suggestTableName(txtDatasetLabel.Text)
-         Dim d As String = Me.txtDatasetLabel.Text
-         If masterDataset.Tables.IndexOf(d) <> -1 Then
+         Dim newDatasetName As String = Me.txtDatasetLabel.Text
+         If masterDataset.Tables.IndexOf(newDatasetName) <> -1 Then
             MsgBox("A dataset with that name exists already. Change the dataset label and click OK.")
             interfaceLoading = False
             Return
@@ -379,16 +379,16 @@ Public Class frmTextFileFormatting
 
          ' final check: never used delimiters should be the one st in the first table
          Dim tempDT As DataTable = masterDataset.Tables(tempDSName)
-         Dim stringarray1() As String = New String() {"DatasetName", "IsMaster", "DBLocation", "numColumns", "saved", "columnNamesArePresent", "numRowsToSkip"}
-         ' objectarray holds the values for the names in stringarray1, position by position, and
+         Dim infoFieldNames() As String = New String() {"DatasetName", "IsMaster", "DBLocation", "numColumns", "saved", "columnNamesArePresent", "numRowsToSkip"}
+         ' infoValues holds the values for the names in infoFieldNames, position by position, and
          ' both grow together in the loop. With comma and tab this adds delimiter1 = "," and
          ' delimiter2 = tab.
-         Dim objectarray() As Object = New Object() {tempDSName, setAsMaster, filelocation, tempDT.Columns.Count, Boolean.Parse("True"), cbFirstRowFieldNames.Checked, CInt(nudLinesToSkip.Value)}
+         Dim infoValues() As Object = New Object() {tempDSName, setAsMaster, filelocation, tempDT.Columns.Count, True, cbFirstRowFieldNames.Checked, CInt(nudLinesToSkip.Value)}
          For i = 0 To delimiter.Length - 1
-            ReDim Preserve stringarray1(stringarray1.Length)
-            stringarray1(stringarray1.Length - 1) = "delimiter" & CStr(i + 1)
-            ReDim Preserve objectarray(objectarray.Length)
-            objectarray(objectarray.Length - 1) = delimiter(i)
+            ReDim Preserve infoFieldNames(infoFieldNames.Length)
+            infoFieldNames(infoFieldNames.Length - 1) = "delimiter" & CStr(i + 1)
+            ReDim Preserve infoValues(infoValues.Length)
+            infoValues(infoValues.Length - 1) = delimiter(i)
          Next
 
          ' Grid types map to colType values: Numeric becomes "input" and Symbolic becomes
@@ -397,7 +397,7 @@ Public Class frmTextFileFormatting
          Dim r As Integer
          Dim str As String
          For r = 0 To tempDT.Columns.Count - 1
-            str = CType(Me.grdfJimmy.Item(1, r + 1), Object).ToString.ToLower
+            str = Me.grdfJimmy.Item(1, r + 1).ToString.ToLower
             If str = "numeric" Then
                tempColTypes(r) = "input"
             ElseIf str = "symbolic" Then
@@ -406,7 +406,7 @@ Public Class frmTextFileFormatting
                tempColTypes(r) = "input(symbolic)" ' if this happens, we have a serious programming bug
             End If
          Next
-         If updateProjectInfoTable(objectarray, stringarray1, True) <> 0 Then
+         If updateProjectInfoTable(infoValues, infoFieldNames, True) <> 0 Then
             MsgBox("Error: Cannot import data. Close this panel and try again.")
             interfaceLoading = False
             Exit Sub
@@ -425,7 +425,7 @@ Public Class frmTextFileFormatting
          End If
 
          ' rename current datasource
-         If fProject.renameDataset(tempDSName, d) <> 0 Then
+         If fProject.renameDataset(tempDSName, newDatasetName) <> 0 Then
             MsgBox("Error: Cannot import data. Close this panel and try again.")
             interfaceLoading = False
             Exit Sub
@@ -437,7 +437,7 @@ Public Class frmTextFileFormatting
          ' Single quotes are doubled to escape them inside a DataTable.Select string literal. The
          ' lookup uses the new name, so it finds a row only if the rename carried the info entry
          ' across.
-         Dim datasetsInfodrs() As DataRow = datasetsInfoDT.Select("DatasetName='" & d.Replace("'", "''") & "'")
+         Dim datasetsInfodrs() As DataRow = datasetsInfoDT.Select("DatasetName='" & newDatasetName.Replace("'", "''") & "'")
          If datasetsInfodrs.Length < 1 Then
             MsgBox("Error: Cannot import data. Close this panel and try again.")
             interfaceLoading = False
@@ -448,7 +448,7 @@ Public Class frmTextFileFormatting
          fProject.fWait.Refresh()
          fShowData.Refresh()
 
-         If loadDataset(datasetsInfodrs(0), d, True, Nothing) <> 0 Then
+         If loadDataset(datasetsInfodrs(0), newDatasetName, True, Nothing) <> 0 Then
             MsgBox("Error: Cannot import data. Close this panel and try again.")
             interfaceLoading = False
             fProject.fWait.Hide()
@@ -458,9 +458,9 @@ Public Class frmTextFileFormatting
 
          End If
          ' Update Current Project Info Grid
-         objectarray = New Object() {d, masterDataset.Tables(d).Rows.Count, Boolean.Parse("False")}
-         stringarray1 = New String() {"DatasetName", "numRows", "saved"}
-         If updateProjectInfoTable(objectarray, stringarray1, False) <> 0 Then
+         infoValues = New Object() {newDatasetName, masterDataset.Tables(newDatasetName).Rows.Count, False}
+         infoFieldNames = New String() {"DatasetName", "numRows", "saved"}
+         If updateProjectInfoTable(infoValues, infoFieldNames, False) <> 0 Then
             interfaceLoading = False
             fProject.fWait.Hide()
             fShowData.Refresh()
@@ -471,7 +471,7 @@ Public Class frmTextFileFormatting
 
          ' populate the master grid
 
-         chosenDatasourceName = d
+         chosenDatasourceName = newDatasetName
          clearDataTable(tempDSName)
          If fShowData.populateMasterGrid("", Not fShowData.showTags, fShowData._rowsToFill) <> 0 Then
             MsgBox(lastError, MsgBoxStyle.Critical, fProject.messageBoxTitle)
@@ -511,7 +511,7 @@ Public Class frmTextFileFormatting
             cmbInputOrDesired.Left = grdfJimmy.GetCellRect(1, grdfJimmy.ColSel, True).Left
             cmbInputOrDesired.Top = grdfJimmy.GetCellRect(1, grdfJimmy.ColSel, True).Top
             cmbInputOrDesired.Width = grdfJimmy.GetCellRect(1, grdfJimmy.ColSel, True).Width
-            cmbInputOrDesired.Text = CType(grdfJimmy.Item(1, oldCol1), Object).ToString
+            cmbInputOrDesired.Text = grdfJimmy.Item(1, oldCol1).ToString
             cmbInputOrDesired.Visible = True
          Catch ex As Exception
             MsgBox(ex.ToString)
@@ -570,7 +570,7 @@ Public Class frmTextFileFormatting
       Dim tempDT As DataTable = masterDataset.Tables(tempDSName)
 
       ' check first that we can actually change what the user is currently pointing at
-      Dim currentText As String = (CType(grdfJimmy.Item(1, grdfJimmy.ColSel), Object).ToString.ToLower)
+      Dim currentText As String = (grdfJimmy.Item(1, grdfJimmy.ColSel).ToString.ToLower)
 
       Dim currentChoice As String = cmbInputOrDesired.Text.ToLower
 
@@ -611,7 +611,7 @@ Public Class frmTextFileFormatting
                Else
                   If tempBool = True Then
                      Dim tempResult As MsgBoxResult = MsgBox("This column seems to contains numeric data. Do you really want to tag this this column as symbolic?", MsgBoxStyle.YesNo, "Data Manager")
-                     If tempResult <> 6 And tempResult <> 1 Then ' 6=yes,1 = ok, 7 = no or cancel
+                     If tempResult <> MsgBoxResult.Yes And tempResult <> MsgBoxResult.Ok Then
                         cmbInputOrDesired.Visible = False
                         interfaceLoading = False
                         Return
@@ -640,37 +640,37 @@ UpdateCurrentChoice:
    ''' </summary>
    Public Function setStyleforMasterGrid(ByVal datasourceName As String) As Integer
 
-      Dim sTemp As String
-      Dim drtemp() As DataRow
-      Dim dttemp As DataTable
-      Dim dttemp1 As DataTable
+      Dim colType As String
+      Dim colDefRows() As DataRow
+      Dim datasetTable As DataTable
+      Dim colDefTable As DataTable
       Dim i As Integer
 
       If masterDataset.Tables.IndexOf(datasourceName) = -1 Then
          logError("Cannot find dataset of name " & datasourceName)
          Return -1
       Else
-         dttemp = masterDataset.Tables(datasourceName)
+         datasetTable = masterDataset.Tables(datasourceName)
       End If
 
       If masterDataset.Tables.IndexOf("NSDatasetsColDef") = -1 Then
          logError("Cannot find NSDatasetsColdef")
          Return -1
       Else
-         dttemp1 = masterDataset.Tables("NSDatasetsColDef")
+         colDefTable = masterDataset.Tables("NSDatasetsColDef")
       End If
 
-      For i = 1 To dttemp.Columns.Count
+      For i = 1 To datasetTable.Columns.Count
          ' Quotes in both names are doubled for the Select filter.
-         drtemp = dttemp1.Select("DatasetName = '" & datasourceName.Replace("'", "''") & "' AND colName='" & dttemp.Columns(i - 1).ColumnName.Replace("'", "''") & "'")
+         colDefRows = colDefTable.Select("DatasetName = '" & datasourceName.Replace("'", "''") & "' AND colName='" & datasetTable.Columns(i - 1).ColumnName.Replace("'", "''") & "'")
 
-         If drtemp.Length < 1 Then
+         If colDefRows.Length < 1 Then
             logError("Cannot find any column definition for column number " & i + 1 & " for the dataset " & datasourceName)
             Return -1
          End If
 
-         sTemp = drtemp(0).Item("colType").ToString
-         Select Case sTemp.ToLower
+         colType = colDefRows(0).Item("colType").ToString
+         Select Case colType.ToLower
             Case Is = "input"
                grdfJimmy.Cols(i).Style.BackColor = Color.Ivory
             Case Is = "desired"
