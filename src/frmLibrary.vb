@@ -7,7 +7,7 @@ Public Class frmLibrary
 
     Public Function setUpControlsOnForm() As Integer
         'set up tool bar based on datasets
-        Dim i As Integer, totalButtons As Integer = 5
+        Dim i As Integer
         ' masterDataset must already hold the NSDatasetsInfo table, or reading Rows fails.
         Dim dtblDatasetsInfo As DataTable = masterDataset.Tables("NSDatasetsInfo")
 

@@ -116,7 +116,7 @@ Public Class frmProject
         NSApp = CreateObject("CaldeNex.Application")
 
         If NSApp Is Nothing Then
-            MsgBox("Could not find an active instance of CaldeNex", 16, "DataManager")
+            MsgBox("Could not find an active instance of CaldeNex", MsgBoxStyle.Critical, "DataManager")
             Exit Sub
         Else
 
@@ -148,7 +148,7 @@ Public Class frmProject
             ' it. A missing file or an exception keeps the field defaults.
             i = readConfigFile()
             If i <> 0 Then
-                MsgBox(lastError, 16, messageBoxTitle)
+                MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
             End If
         Catch ex As Exception
 
@@ -169,12 +169,12 @@ Public Class frmProject
         ' The definition tables must exist before newProject and showHideDatasetMenuItems, which
         ' read NSDatasetsInfo.
         If createProjectInfoTable() <> 0 Then
-            MsgBox("Cannot create project definition table. Project cannot not be saved.", 16, messageBoxTitle)
+            MsgBox("Cannot create project definition table. Project cannot not be saved.", MsgBoxStyle.Critical, messageBoxTitle)
             Exit Sub
         End If
 
         If createDatasetColumnInfoTable("") <> 0 Then
-            MsgBox("Cannot create column definition table. Project cannot not be saved.", 16, messageBoxTitle)
+            MsgBox("Cannot create column definition table. Project cannot not be saved.", MsgBoxStyle.Critical, messageBoxTitle)
             Exit Sub
         End If
         'fill up form of the library. set its fProject to Me and inside that form fill up the datagrid.
@@ -255,7 +255,7 @@ Public Class frmProject
 
         If dbExt = ".mdb" OrElse dbExt = ".xls" Then
             'show the choose Data frame
-            Call chooseDataSource(System.IO.Path.GetExtension(chosenDatasourceName).ToLower, OpenFileDialog1.FileName)
+            Call chooseDataSource(dbExt, OpenFileDialog1.FileName)
             If fChoose Is Nothing Then
                 fChoose = New frmChooseDatasource()
             ElseIf fChoose.IsDisposed() = True Then
@@ -301,13 +301,13 @@ Public Class frmProject
             Case ".mdb"
                 i = getAccessDBTableNames(True, dbLocation, tableList)
                 If i <> 0 Then
-                    MsgBox(getErrorCodeDescription(i), 16)
+                    MsgBox(getErrorCodeDescription(i), MsgBoxStyle.Critical)
                     GoTo 200
                 End If
             Case ".xls"
                 i = getExcelDBWorksheetNames(dbLocation, tableList)
                 If i <> 0 Then
-                    MsgBox(getErrorCodeDescription(i), 16)
+                    MsgBox(getErrorCodeDescription(i), MsgBoxStyle.Critical)
                     GoTo 200
                 End If
         End Select
@@ -319,7 +319,6 @@ Public Class frmProject
     Public Shared Function populateMasterGrid(ByRef dataForm As frmShowData, ByVal datasourceName As String, Optional ByVal bindToDatasource As Boolean = True, Optional ByVal rowsToFill As Integer = 0) As Integer
         ' This returns -1 after logError when the data form is missing or disposed. Otherwise it
         ' returns the form's own result.
-        Dim i As Integer = 0
 
         If IsNothing(dataForm) = True Then
             logError("frmShowData form was set to Nothing")
@@ -331,8 +330,7 @@ Public Class frmProject
             Return -1
         End If
 
-        i = dataForm.populateMasterGrid(datasourceName, bindToDatasource, rowsToFill)
-        Return i
+        Return dataForm.populateMasterGrid(datasourceName, bindToDatasource, rowsToFill)
 
     End Function
 
@@ -359,12 +357,12 @@ Public Class frmProject
 
 
         If fShowData.grdfMasterGrid.Cols(c1).DataType.Name Is GetType(System.String) Then
-            MsgBox("Cannot find correlation for a column of symbolic data", 16, messageBoxTitle)
+            MsgBox("Cannot find correlation for a column of symbolic data", MsgBoxStyle.Critical, messageBoxTitle)
 
         End If
 
         If fShowData.grdfMasterGrid.Cols(c2).DataType.Name Is GetType(System.String) Then
-            MsgBox("Cannot find correlation for a column of symbolic data", 16, messageBoxTitle)
+            MsgBox("Cannot find correlation for a column of symbolic data", MsgBoxStyle.Critical, messageBoxTitle)
 
         End If
 
@@ -374,9 +372,9 @@ Public Class frmProject
         If c1 <> c2 Then
             i = getCorrelation(c1 - 1, c2 - 1, cor, "")
             If i <> 0 Then
-                MsgBox("Cannot get Correlation for the two columns selected", 16, messageBoxTitle)
+                MsgBox("Cannot get Correlation for the two columns selected", MsgBoxStyle.Critical, messageBoxTitle)
             Else
-                MsgBox("Correlation : " & cor, 64, messageBoxTitle)
+                MsgBox("Correlation : " & cor, MsgBoxStyle.Information, messageBoxTitle)
             End If
 
         End If
@@ -395,20 +393,20 @@ Public Class frmProject
     Public Sub showHideDatasetMenuItems(Optional ByVal show As Boolean = True)
         ' The save items are enabled only when the project is not new and show is True. The title
         ' ends in "*]" while unsaved.
-        Dim findColumns As Boolean = True
+        Dim enableSave As Boolean = True
 
-        findColumns = Not newProj 'if a new project, there are no columns
+        enableSave = Not newProj 'if a new project, there are no columns
 
         If show = False Then
-            findColumns = False
+            enableSave = False
         End If
-        Me.mnuSaveAll.Enabled = findColumns
-        Me.mnuSaveDataset.Enabled = findColumns
-        Me.mnuSaveDatasetAs.Enabled = findColumns
-        Me.mnuSaveProject.Enabled = findColumns
-        Me.mnuSaveProjectAs.Enabled = findColumns
-        fShowData.btnSaveDataset.Enabled = findColumns
-        fShowData.btnSaveAllDatasets.Enabled = findColumns
+        Me.mnuSaveAll.Enabled = enableSave
+        Me.mnuSaveDataset.Enabled = enableSave
+        Me.mnuSaveDatasetAs.Enabled = enableSave
+        Me.mnuSaveProject.Enabled = enableSave
+        Me.mnuSaveProjectAs.Enabled = enableSave
+        fShowData.btnSaveDataset.Enabled = enableSave
+        fShowData.btnSaveAllDatasets.Enabled = enableSave
 
         Me.Text = messageBoxTitle & " - [" & projName
 
@@ -438,7 +436,6 @@ Public Class frmProject
     Private Sub mnuCloseProject_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuCloseProject.Click
         Dim i As Integer
         Dim newanswer As Microsoft.VisualBasic.MsgBoxResult
-        Dim findColumns As Boolean = True
 
         'If project had been not saved, ask to save it.
         If projIsSaved = False And newProj = False Then
@@ -492,14 +489,14 @@ Public Class frmProject
                 If saved = False Then
                     datasetName = CStr(dtf.Rows(d).Item("DatasetName"))
                     If saveDataset(datasetName) <> 0 Then
-                        MsgBox(lastError, 16, messageBoxTitle)
+                        MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
                     End If
                 End If
 
             Next
 
-        Catch er11 As Exception
-            MsgBox("Error while saving your datasets as csv files.", 16, messageBoxTitle)
+        Catch ex As Exception
+            MsgBox("Error while saving your datasets as csv files.", MsgBoxStyle.Critical, messageBoxTitle)
         End Try
 
         saveProject()
@@ -579,25 +576,25 @@ Public Class frmProject
         Dim dtfcol As System.Data.DataTable = masterDataset.Tables("NSDatasetsColDef")
         ' Single quotes are doubled for the Select filter, so a name a'b becomes
         ' DatasetName='a''b'.
-        Dim rowsinfo() As System.Data.DataRow = dtfcol.Select("DatasetName='" & originalName.Replace("'", "''") & "'")
+        Dim matchingRows() As System.Data.DataRow = dtfcol.Select("DatasetName='" & originalName.Replace("'", "''") & "'")
 
-        For i = 0 To rowsinfo.Length - 1
-            rowsinfo(i).Item("DatasetName") = newName
+        For i = 0 To matchingRows.Length - 1
+            matchingRows(i).Item("DatasetName") = newName
         Next
 
         ' AcceptChanges commits the edits, so the rows are not left flagged as modified.
         dtfcol.AcceptChanges()
 
-        rowsinfo = dtfinfo.Select("DatasetName='" & originalName.Replace("'", "''") & "'")
+        matchingRows = dtfinfo.Select("DatasetName='" & originalName.Replace("'", "''") & "'")
 
-        For i = 0 To rowsinfo.Length - 1
-            rowsinfo(i).Item("DatasetName") = newName
+        For i = 0 To matchingRows.Length - 1
+            matchingRows(i).Item("DatasetName") = newName
         Next
 
         'See if the changed dataset was the parent of some child. If so, change the name in the ChildOf Column.
-        rowsinfo = dtfinfo.Select("ChildOf='" & originalName.Replace("'", "''") & "'")
-        For i = 0 To rowsinfo.Length - 1
-            rowsinfo(i).Item("ChildOf") = newName
+        matchingRows = dtfinfo.Select("ChildOf='" & originalName.Replace("'", "''") & "'")
+        For i = 0 To matchingRows.Length - 1
+            matchingRows(i).Item("ChildOf") = newName
         Next
         dtfinfo.AcceptChanges()
 
@@ -619,12 +616,12 @@ Public Class frmProject
         Dim dialogresult1 As DialogResult
 
         If checkForProjectDefTables() <> 0 Then
-            MsgBox("Cannot find project definition tables. Project might be corrupted.", 16, messageBoxTitle)
+            MsgBox("Cannot find project definition tables. Project might be corrupted.", MsgBoxStyle.Critical, messageBoxTitle)
             Exit Function
         End If
 
         If masterDataset.Tables.IndexOf(datasetName) = -1 Then
-            MsgBox("Cannot find the dataset in the masterDataset. Project might be corrupted.", 16, messageBoxTitle)
+            MsgBox("Cannot find the dataset in the masterDataset. Project might be corrupted.", MsgBoxStyle.Critical, messageBoxTitle)
             Exit Function
         End If
 
@@ -632,7 +629,7 @@ Public Class frmProject
         dtf = masterDataset.Tables("NSDatasetsInfo")
         rows = dtf.Select("DatasetName='" & datasetName.Replace("'", "''") & "'")
         If rows.Length < 1 Then
-            MsgBox("Cannot find the table in the project definition file", 16, messageBoxTitle)
+            MsgBox("Cannot find the table in the project definition file", MsgBoxStyle.Critical, messageBoxTitle)
             Exit Function
         End If
         datasource = rows(0).Item("DBLocation").ToString
@@ -674,9 +671,9 @@ Public Class frmProject
         fWait.Refresh()
 
         ' useISAM and defaultdelim come from dmconfig.txt.
-        i = createTextFileFromDataset(Me.useISAM, datasource, datasetName, CChar(Me.defaultdelim), True, filters, Nothing, 5)
+        i = createTextFileFromDataset(Me.useISAM, datasource, datasetName, Me.defaultdelim, True, filters, Nothing, 5)
         If i <> 0 Then
-            MsgBox(lastError, 16, messageBoxTitle)
+            MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
         End If
 
         Me.Refresh()
@@ -686,7 +683,7 @@ Public Class frmProject
 
     Private Sub mnuSaveDataset_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSaveDataset.Click
         If saveDataset(chosenDatasourceName) <> 0 Then
-            MsgBox(lastError, 16, messageBoxTitle)
+            MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
         End If
     End Sub
 
@@ -812,7 +809,7 @@ Public Class frmProject
         Dim tablelist() As String
         Dim i, ub, lb As Integer
         Dim tableName As String
-        Dim multipleMaster As Boolean = False
+        Dim masterExists As Boolean = False
         Dim setAsMaster As Boolean = True
 
         ' NSDatasetsInfo must exist for the master scan below, so missing definition tables are
@@ -828,15 +825,15 @@ Public Class frmProject
         'base file. If this field is marked with false then the database is not a master datafile
         Dim datasetinfo As System.Data.DataTable = masterDataset.Tables("NSDatasetsInfo")
 
-        multipleMaster = False
+        masterExists = False
 
         ' The scan stops at the first row whose IsMaster is True. Rows with a non-Boolean IsMaster
         ' count as not master.
         For i = 0 To datasetinfo.Rows.Count - 1
             If datasetinfo.Rows(i).Item("IsMaster").GetType Is GetType(Boolean) Then
-                multipleMaster = CBool(datasetinfo.Rows(i).Item("IsMaster"))
+                masterExists = CBool(datasetinfo.Rows(i).Item("IsMaster"))
             End If
-            If multipleMaster = True Then
+            If masterExists = True Then
                 'if multiple master files are not allowed, warn the user that this action will delete the other master files
                 If allowMultipleDataFiles = False Then
                     Dim newanswer As Microsoft.VisualBasic.MsgBoxResult
@@ -864,7 +861,7 @@ Public Class frmProject
             fWait.Show()
             fWait.Refresh()
 
-            If multipleMaster = True Then
+            If masterExists = True Then
                 If allowMultipleDataFiles = False Then
 
                     ' i still holds the index of the master row the scan above stopped at; nothing
@@ -898,7 +895,7 @@ Public Class frmProject
             dbExt = System.IO.Path.GetExtension(chosenDatasourceName).ToLower
             If dbExt = ".mdb" OrElse dbExt = ".xls" Then
                 'show the choose Data frame
-                If chooseDataSource(System.IO.Path.GetExtension(chosenDatasourceName).ToLower, OpenFileDialog1.FileName) <> 0 Then
+                If chooseDataSource(dbExt, OpenFileDialog1.FileName) <> 0 Then
                     fWait.Hide()
                     Exit Sub
                 End If
@@ -917,7 +914,7 @@ Public Class frmProject
                         fChoose.cbSelect.Items.Add(datasourceNames(i))
                     End If
                 Next
-                If System.IO.Path.GetExtension(chosenDatasourceName).ToLower = ".xls" Then
+                If dbExt = ".xls" Then
                     Me.fChoose.Label1.Text = "Choose the worksheet from which data is to be imported:"
                 Else
                     Me.fChoose.Label1.Text = "Choose the table from which data is to be imported:"
@@ -963,12 +960,11 @@ Public Class frmProject
         Dim newanswer As Microsoft.VisualBasic.MsgBoxResult
         Dim i As Integer
         If projIsSaved = False And newProj = False Then
-            ' 4 is MsgBoxStyle.YesNo; 6 and 1 are MsgBoxResult.Yes and Ok.
-            newanswer = MsgBox("Do you want to save the changes you made to " & projName & "?", 4, messageBoxTitle)
-            If newanswer = 6 Or newanswer = 1 Then
+            newanswer = MsgBox("Do you want to save the changes you made to " & projName & "?", MsgBoxStyle.YesNo, messageBoxTitle)
+            If newanswer = MsgBoxResult.Yes Or newanswer = MsgBoxResult.Ok Then
                 i = saveAll()
                 If i <> 0 Then
-                    MsgBox("Could not save project.", 16, messageBoxTitle)
+                    MsgBox("Could not save project.", MsgBoxStyle.Critical, messageBoxTitle)
                 End If
             End If
         End If
@@ -999,7 +995,7 @@ Public Class frmProject
             If newanswer = MsgBoxResult.Yes Or newanswer = MsgBoxResult.Ok Then
                 i = saveAll()
                 If i <> 0 Then
-                    MsgBox("Could not save project.", 16, messageBoxTitle)
+                    MsgBox("Could not save project.", MsgBoxStyle.Critical, messageBoxTitle)
                 End If
             End If
         End If
@@ -1032,7 +1028,7 @@ Public Class frmProject
         i = mdleDataAccess.openProject(projLocation, "", True)
         'get the information to open the dataset table. 
         If i <> 0 Then
-            MsgBox(lastError, 16, messageBoxTitle)
+            MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
             fWait.Hide()
             closeProject()
         Else
@@ -1102,7 +1098,7 @@ Public Class frmProject
                 answer = MsgBox(datasetinfo.Rows(j).Item("DatasetName") & " is not saved. Do you want to save it now?", MsgBoxStyle.YesNo, messageBoxTitle)
                 If answer = MsgBoxResult.Yes Then
                     If saveDataset(CStr(datasetinfo.Rows(j).Item("DatasetName"))) <> 0 Then
-                        MsgBox("Could not save " & datasetinfo.Rows(j).Item("DatasetName") & Chr(10) & lastError, 16, messageBoxTitle)
+                        MsgBox("Could not save " & datasetinfo.Rows(j).Item("DatasetName") & Chr(10) & lastError, MsgBoxStyle.Critical, messageBoxTitle)
                     End If
                 ElseIf answer = MsgBoxResult.No Then
                     ' deleteDataset shows its own confirmation, so answering No here leads to a
@@ -1124,7 +1120,7 @@ Public Class frmProject
         fShowData.Refresh()
 
         If mdleDataAccess.saveProject(projLocation) <> 0 Then
-            MsgBox(lastError, 16, messageBoxTitle)
+            MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
             fWait.Hide()
             Exit Sub
         End If
@@ -1181,7 +1177,7 @@ Public Class frmProject
         fShowData.Refresh()
 
         If mdleDataAccess.saveProject(projLocation) <> 0 Then
-            MsgBox(lastError, 16, messageBoxTitle)
+            MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
             fWait.Hide()
             Exit Sub
         End If
@@ -1279,7 +1275,7 @@ Public Class frmProject
             Dim i As Integer
             i = fShowData.populateMasterGrid("", Not fShowData.showTags, fShowData._rowsToFill)
             If i <> 0 Then
-                MsgBox(lastError, 16, messageBoxTitle)
+                MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
             End If
 
         End If
@@ -1290,7 +1286,7 @@ Public Class frmProject
         If fShowData.gridEmpty = False Then
             fShowData._rowsToFill = 0
             If fShowData.populateMasterGrid("", Not fShowData.showTags, fShowData._rowsToFill) <> 0 Then
-                MsgBox(lastError, 16, messageBoxTitle)
+                MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
                 Exit Sub
             End If
             mnuGridSetto100.Checked = False
@@ -1303,7 +1299,7 @@ Public Class frmProject
         If fShowData.gridEmpty = False Then
             fShowData._rowsToFill = 100
             If fShowData.populateMasterGrid("", Not fShowData.showTags, fShowData._rowsToFill) <> 0 Then
-                MsgBox(lastError, 16, messageBoxTitle)
+                MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
                 Exit Sub
             End If
             mnuGridSetto100.Checked = True
@@ -1319,7 +1315,7 @@ Public Class frmProject
             ' exist in masterDataset.
             fShowData._rowsToFill = masterDataset.Tables(chosenDatasourceName).Rows.Count
             If fShowData.populateMasterGrid("", Not fShowData.showTags, fShowData._rowsToFill) <> 0 Then
-                MsgBox(lastError, 16, messageBoxTitle)
+                MsgBox(lastError, MsgBoxStyle.Critical, messageBoxTitle)
                 Exit Sub
             End If
             mnuGridSetto100.Checked = False
@@ -1530,7 +1526,6 @@ Public Class frmProject
     Public Sub closeProjectM(Optional ByVal appExiting As Boolean = False)
         Dim i As Integer
         Dim newanswer As Microsoft.VisualBasic.MsgBoxResult
-        Dim findColumns As Boolean = True
 
         'If project had been not saved, ask to save it.
         If projIsSaved = False And newProj = False Then
@@ -1567,7 +1562,6 @@ Public Class frmProject
         Dim newanswer As Microsoft.VisualBasic.MsgBoxResult
 
         Dim i As Integer
-        Dim findColumns As Boolean = True
 
         'If project had been not saved, ask to save it.
         If projIsSaved = False And newProj = False Then

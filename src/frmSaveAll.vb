@@ -20,7 +20,7 @@ Partial Public Class frmSaveAll
         Dim nsDatasetTable As DataTable
         Dim saveText As String
         Dim i As Integer
-        Dim prjSaved As Boolean = False
+        Dim datasetSaved As Boolean = False
 
         saveText = ""
         ' A nonzero result stops the listing, leaving only the heading text on the label.
@@ -38,7 +38,7 @@ Partial Public Class frmSaveAll
 
         If fProject.projIsSaved Then
             ' Status lines are appended to the designer heading text, one per item.
-            lblSaveText.Text &= "" & vbLf & fProject.projName & "  Saved" & vbLf
+            lblSaveText.Text &= vbLf & fProject.projName & "  Saved" & vbLf
 
         Else
             lblSaveText.Text &= vbLf & fProject.projName & "  Not Saved" & vbLf
@@ -52,15 +52,15 @@ Partial Public Class frmSaveAll
         For i = 0 To nsDatasetTable.Rows.Count - 1
             ' The saved column may hold DBNull or another type; anything not Boolean is listed as
             ' not saved.
-            If CType(nsDatasetTable.Rows(i).Item("saved").GetType, System.Type) Is Type.GetType("System.Boolean") Then
-                prjSaved = CType(nsDatasetTable.Rows(i).Item("saved"), Boolean)
+            If nsDatasetTable.Rows(i).Item("saved").GetType Is Type.GetType("System.Boolean") Then
+                datasetSaved = CType(nsDatasetTable.Rows(i).Item("saved"), Boolean)
 
             Else
-                prjSaved = False
+                datasetSaved = False
 
             End If
 
-            If Not prjSaved Then
+            If Not datasetSaved Then
                 lblSaveText.Text = lblSaveText.Text & vbLf & nsDatasetTable.Rows(i).Item("DatasetName").ToString & "  Not Saved"
 
             Else

@@ -61,34 +61,27 @@ Public Class frmSetupDatasets
         interfaceLoading = False
 
         Dim ret() As DataRow
-        Dim curTrainFile As String
         Dim trainDataset As DataTable, totalRows, totalCols As Integer, inputCount, desiredCount As Integer, colDefs As DataTable
 
         ' If several rows carry the same tag, only the first is used.
         ret = masterDataset.tables("NSDatasetsInfo").Select("DatasetTag='Train'")
         If ret.Length > 0 Then
-            curTrainFile = ret(0)("DatasetName").ToString
-            cmbTrain.Text = curTrainFile
+            cmbTrain.Text = ret(0)("DatasetName").ToString
         End If
 
         ret = masterDataset.tables("NSDatasetsInfo").Select("DatasetTag='CrossVal'")
         If ret.Length > 0 Then
-            Dim curXVFile As String = ret(0)("DatasetName").ToString
-            cmbXV.Text = curXVFile
+            cmbXV.Text = ret(0)("DatasetName").ToString
         End If
 
-        Dim curTestFile As String
         ret = masterDataset.tables("NSDatasetsInfo").Select("DatasetTag='Test'")
         If ret.Length > 0 Then
-            curTestFile = ret(0)("DatasetName").ToString
-            cmbTest.Text = curTestFile
+            cmbTest.Text = ret(0)("DatasetName").ToString
         End If
 
-        Dim curProdFile As String
         ret = masterDataset.tables("NSDatasetsInfo").Select("DatasetTag='Production'")
         If ret.Length > 0 Then
-            curProdFile = ret(0)("DatasetName").ToString
-            cmbProduction.Text = curProdFile
+            cmbProduction.Text = ret(0)("DatasetName").ToString
         End If
 
         ' The flag is set again so fillComboBoxes and the placeholder text below do not trigger
@@ -106,14 +99,14 @@ Public Class frmSetupDatasets
         ' Load Data is enabled only when the simulator reports an active breadboard at the time
         ' the dialog opens.
         cmdLoadData.Enabled = False
-        Dim fNeural As Object
+        Dim nsApp As Object
         ' Late-bound COM object, so every member call below is resolved at run time.
-        fNeural = CreateObject("CaldeNex.Application")
+        nsApp = CreateObject("CaldeNex.Application")
 
-        If Not fNeural Is Nothing Then
+        If Not nsApp Is Nothing Then
             Dim tempBB As Object
-            fNeural.Minimize()
-            tempBB = fNeural.activeBreadboard
+            nsApp.Minimize()
+            tempBB = nsApp.activeBreadboard
 
             If Not tempBB Is Nothing Then
                 cmdLoadData.Enabled = True
@@ -487,7 +480,6 @@ Public Class frmSetupDatasets
 
         ' Check if the train dataset specified can be located
         Dim trainDatasetName As String
-        Dim crayonCompliant As Boolean
 
         ' The form is hidden before validation and is shown again only on the missing-desired path
         ' below.
@@ -784,20 +776,20 @@ Public Class frmSetupDatasets
         ' In load mode, every dataset already on the breadboard's file components is removed
         ' before the project is saved.
         If Not launchNB Then
-            Dim fNeural As Object, curBB As Object, bIsInputFileOnBreadboard As Boolean
+            Dim nsApp As Object, curBB As Object, bIsInputFileOnBreadboard As Boolean
             Dim bIsDesiredFileOnBreadboard As Boolean, curDataSet As String, curFileName As String
             Dim noOfInputDataSets As Integer, noOfDesiredDataSet As Integer, ctr2 As Integer
             Dim inputFileName As String, desiredFileName As String, tempDir As String, inputDatasetName As String, desireddatasetname As String
 
-            fNeural = CreateObject("CaldeNex.Application")
+            nsApp = CreateObject("CaldeNex.Application")
 
-            If fNeural Is Nothing Then
+            If nsApp Is Nothing Then
                 MsgBox("Could not find an active instance of CaldeNex", MsgBoxStyle.Critical, _
                     fProject.messageBoxTitle)
                 Exit Sub
             End If
 
-            curBB = fNeural.activeBreadboard
+            curBB = nsApp.activeBreadboard
 
             If curBB Is Nothing Then
                 MsgBox("Could not find an active breadboard", MsgBoxStyle.Critical, _
@@ -937,7 +929,7 @@ Public Class frmSetupDatasets
         ' Get the number of inputs and outputs
         Dim inputCount As Integer = 0
         Dim desiredCount As Integer = 0
-        Dim datasetRows() As DataRow, ctr3 As Integer
+        Dim datasetRows() As DataRow, colIdx As Integer
 
 
         ' inputCount and desiredCount from training are the reference every other dataset is
@@ -1155,7 +1147,7 @@ Public Class frmSetupDatasets
 
             ' Builds a command such as "...\NeuralBuilder.exe /g /f /i 4 /o 1 /t 120 /c 0" from
             ' the training counts. xvRows stays 0 when cross validation was dropped.
-            param = "" & neuralBuilderPath & " /g /f /i " & inputCount & " /o " & desiredCount & " /t " & trainRows & " /c " & xvRows
+            param = neuralBuilderPath & " /g /f /i " & inputCount & " /o " & desiredCount & " /t " & trainRows & " /c " & xvRows
 
             ' With Wait set to True, Shell blocks this thread until Neural Builder exits. The
             ' active breadboard is read only after that.
@@ -1251,21 +1243,21 @@ Public Class frmSetupDatasets
         datasetRows = coldefDT.Select("DatasetName='" & _
                 escapeFilterValue(trainDatasetName) & "'")
 
-        ' Each call tags one column, ctr3 to ctr3, so coldef rows are assumed to be in the file's
+        ' Each call tags one column, colIdx to colIdx, so coldef rows are assumed to be in the file's
         ' column order. The tag follows colType: 1 for "input", 2 for "input(symbolic)", 0 for
         ' every other type.
-        For ctr3 = 0 To datasetRows.Length - 1
+        For colIdx = 0 To datasetRows.Length - 1
 
-            Select Case datasetRows(ctr3)("colType").ToString.ToLower
+            Select Case datasetRows(colIdx)("colType").ToString.ToLower
                 Case "input"
                     curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                        CStr(ctr3) & "," & CStr(ctr3) & ",1 )")
+                        CStr(colIdx) & "," & CStr(colIdx) & ",1 )")
                 Case "input(symbolic)"
                     curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                        CStr(ctr3) & "," & CStr(ctr3) & ",2 )")
+                        CStr(colIdx) & "," & CStr(colIdx) & ",2 )")
                 Case Else
                     curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                        CStr(ctr3) & "," & CStr(ctr3) & ",0 )")
+                        CStr(colIdx) & "," & CStr(colIdx) & ",0 )")
             End Select
 
         Next
@@ -1280,18 +1272,18 @@ Public Class frmSetupDatasets
             curBB.send("desiredFile. setDataSetForActiveFile ( ""Training"" )")
             curBB.send("desiredFile. beginCustomizeOfActiveFile (  )")
 
-            For ctr3 = 0 To datasetRows.Length - 1
+            For colIdx = 0 To datasetRows.Length - 1
 
-                Select Case datasetRows(ctr3)("colType").ToString.ToLower
+                Select Case datasetRows(colIdx)("colType").ToString.ToLower
                     Case "desired"
                         curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",1 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",1 )")
                     Case "desired(symbolic)"
                         curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",2 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",2 )")
                     Case Else
                         curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",0 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",0 )")
                 End Select
 
             Next
@@ -1311,18 +1303,18 @@ Public Class frmSetupDatasets
             datasetRows = coldefDT.Select("DatasetName='" & _
                     escapeFilterValue(xvDatasetName) & "'")
 
-            For ctr3 = 0 To datasetRows.Length - 1
+            For colIdx = 0 To datasetRows.Length - 1
 
-                Select Case datasetRows(ctr3)("colType").ToString.ToLower
+                Select Case datasetRows(colIdx)("colType").ToString.ToLower
                     Case "input"
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",1 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",1 )")
                     Case "input(symbolic)"
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",2 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",2 )")
                     Case Else
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",0 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",0 )")
                 End Select
 
             Next
@@ -1336,18 +1328,18 @@ Public Class frmSetupDatasets
                 curBB.send("desiredFile. setDataSetForActiveFile ( ""Cross Validation"" )")
                 curBB.send("desiredFile. beginCustomizeOfActiveFile (  )")
 
-                For ctr3 = 0 To datasetRows.Length - 1
+                For colIdx = 0 To datasetRows.Length - 1
 
-                    Select Case datasetRows(ctr3)("colType").ToString.ToLower
+                    Select Case datasetRows(colIdx)("colType").ToString.ToLower
                         Case "desired"
                             curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                                CStr(ctr3) & "," & CStr(ctr3) & ",1 )")
+                                CStr(colIdx) & "," & CStr(colIdx) & ",1 )")
                         Case "desired(symbolic)"
                             curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                                CStr(ctr3) & "," & CStr(ctr3) & ",2 )")
+                                CStr(colIdx) & "," & CStr(colIdx) & ",2 )")
                         Case Else
                             curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                                CStr(ctr3) & "," & CStr(ctr3) & ",0 )")
+                                CStr(colIdx) & "," & CStr(colIdx) & ",0 )")
                     End Select
 
                 Next
@@ -1366,18 +1358,18 @@ Public Class frmSetupDatasets
             datasetRows = coldefDT.Select("DatasetName='" & _
                     escapeFilterValue(testDatasetName) & "'")
 
-            For ctr3 = 0 To datasetRows.Length - 1
+            For colIdx = 0 To datasetRows.Length - 1
 
-                Select Case datasetRows(ctr3)("colType").ToString.ToLower
+                Select Case datasetRows(colIdx)("colType").ToString.ToLower
                     Case "input"
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",1 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",1 )")
                     Case "input(symbolic)"
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",2 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",2 )")
                     Case Else
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",0 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",0 )")
                 End Select
 
             Next
@@ -1390,18 +1382,18 @@ Public Class frmSetupDatasets
                 curBB.send("desiredFile. setDataSetForActiveFile ( ""Testing"" )")
                 curBB.send("desiredFile. beginCustomizeOfActiveFile (  )")
 
-                For ctr3 = 0 To datasetRows.Length - 1
+                For colIdx = 0 To datasetRows.Length - 1
 
-                    Select Case datasetRows(ctr3)("colType").ToString.ToLower
+                    Select Case datasetRows(colIdx)("colType").ToString.ToLower
                         Case "desired"
                             curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                                CStr(ctr3) & "," & CStr(ctr3) & ",1 )")
+                                CStr(colIdx) & "," & CStr(colIdx) & ",1 )")
                         Case "desired(symbolic)"
                             curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                                CStr(ctr3) & "," & CStr(ctr3) & ",2 )")
+                                CStr(colIdx) & "," & CStr(colIdx) & ",2 )")
                         Case Else
                             curBB.send("desiredFile. setColumnTagForActiveFile ( " & _
-                                CStr(ctr3) & "," & CStr(ctr3) & ",0 )")
+                                CStr(colIdx) & "," & CStr(colIdx) & ",0 )")
                     End Select
 
                 Next
@@ -1421,18 +1413,18 @@ Public Class frmSetupDatasets
             datasetRows = coldefDT.Select("DatasetName='" & _
                     escapeFilterValue(prodDatasetName) & "'")
 
-            For ctr3 = 0 To datasetRows.Length - 1
+            For colIdx = 0 To datasetRows.Length - 1
 
-                Select Case datasetRows(ctr3)("colType").ToString.ToLower
+                Select Case datasetRows(colIdx)("colType").ToString.ToLower
                     Case "input"
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",1 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",1 )")
                     Case "input(symbolic)"
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",2 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",2 )")
                     Case Else
                         curBB.send("inputFile. setColumnTagForActiveFile ( " & _
-                            CStr(ctr3) & "," & CStr(ctr3) & ",0 )")
+                            CStr(colIdx) & "," & CStr(colIdx) & ",0 )")
                 End Select
 
             Next
@@ -1455,9 +1447,9 @@ Public Class frmSetupDatasets
     ''' Opens DataManager.chm from the executable's folder through its file association.
     ''' </summary>
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Dim ctHelpFile As String
-        ctHelpFile = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "DataManager.chm")
-        System.Diagnostics.Process.Start(ctHelpFile)
+        Dim helpFilePath As String
+        helpFilePath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "DataManager.chm")
+        System.Diagnostics.Process.Start(helpFilePath)
 
     End Sub
 End Class
