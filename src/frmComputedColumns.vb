@@ -7,7 +7,7 @@ Public Class frmComputedColumns
   Inherits System.Windows.Forms.Form
 
   Public datasetName As String = ""
-  Public interfaceLoading As String = True
+  Public interfaceLoading As Boolean = True
   Public WithEvents fShowData As frmShowData
   Public WithEvents fProject As frmProject
 
@@ -70,7 +70,7 @@ Public Class frmComputedColumns
   End Sub
 
   Public Sub addComputedColumn(ByVal addAsNew As Boolean)
-    Dim sel0 As CellRange
+    Dim columnRange As CellRange
 
     If masterDataset.Tables(datasetName).Columns.IndexOf(cmbColumns.Text) = -1 Then
       MsgBox("Cannot find column in column collection of the dataset.", MsgBoxStyle.Critical, fProject.messageBoxTitle)
@@ -111,11 +111,11 @@ Public Class frmComputedColumns
 
     ' Grid indices run one ahead of table indices, so table column 2 is grid column 3. Rows start
     ' at 1, leaving grid row 0 out of the selection.
-    sel0.c1 = masterDataset.Tables(datasetName).Columns.IndexOf(cmbColumns.Text) + 1
-    sel0.c2 = masterDataset.Tables(datasetName).Columns.IndexOf(cmbColumns.Text) + 1
-    sel0.r1 = 1
-    sel0.r2 = fShowData.grdfMasterGrid.Rows.Count - 1
-    fShowData.grdfMasterGrid.Select(sel0, True)
+    columnRange.c1 = masterDataset.Tables(datasetName).Columns.IndexOf(cmbColumns.Text) + 1
+    columnRange.c2 = masterDataset.Tables(datasetName).Columns.IndexOf(cmbColumns.Text) + 1
+    columnRange.r1 = 1
+    columnRange.r2 = fShowData.grdfMasterGrid.Rows.Count - 1
+    fShowData.grdfMasterGrid.Select(columnRange, True)
 
     interfaceLoading = False
 

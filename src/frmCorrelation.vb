@@ -93,20 +93,20 @@ Public Class frmCorrelation
         Dim x As Integer
         Dim y As Integer
         Dim currentRows() As System.Data.DataRow
-        Dim apples As Integer
+        Dim pointCount As Integer
         Dim Xaxis As Axis
         Dim i As Integer
         Dim workingWithDataset As DataTable = masterDataset.Tables(datasetName)
         Dim colDefDataset As DataTable = masterDataset.Tables("NSDatasetsColdef")
-        Dim w As Object = cmbColumns.Text
+        Dim selectedColumn As String = cmbColumns.Text
 
-        If masterDataset.Tables(datasetName).Columns.IndexOf(w) = -1 Then
+        If masterDataset.Tables(datasetName).Columns.IndexOf(selectedColumn) = -1 Then
             MsgBox("Cannot find column in column collection")
             Exit Sub
         End If
 
         'check the DB column type if its STATS
-        currentRows = colDefDataset.Select("DatasetName='" & Replace(datasetName, "'", "''") & "' AND colName='" & Replace(CStr(w), "'", "''") & "'")
+        currentRows = colDefDataset.Select("DatasetName='" & Replace(datasetName, "'", "''") & "' AND colName='" & Replace(selectedColumn, "'", "''") & "'")
         If currentRows.Length > 0 Then
             If currentRows(0).Item("colType").ToString.ToLower = "skip" Or InStr(currentRows(0).Item("colType").ToString.ToLower, "symbolic", CompareMethod.Text) <> 0 Then
                 MsgBox("Column is symbolic. Cannot find correlation for symbolic columns")
@@ -121,9 +121,9 @@ Public Class frmCorrelation
             RaiseEvent StartProcessing()
         End If
 
-        apples = 0 'the number of points
+        pointCount = 0 'the number of points
 
-        x = masterDataset.Tables(datasetName).Columns.IndexOf(w)
+        x = masterDataset.Tables(datasetName).Columns.IndexOf(selectedColumn)
         lbColumns.Items.Clear()
 
         ' Cleared so ReDim Preserve starts new arrays and no bars from the previous column remain.
@@ -140,21 +140,21 @@ Public Class frmCorrelation
 
                     If getCorrelation(x, y, r, datasetName) = 0 Then
                         lbColumns.Items.Add(Format(r, "0.00") & " - " & workingWithDataset.Columns(i).ColumnName)
-                        ReDim Preserve myY(apples)
-                        myY(apples) = r
-                        ReDim Preserve myX(apples)
-                        ' Bars sit at X = 1, 2, 3… in list order; the first entry is plotted at X
+                        ReDim Preserve myY(pointCount)
+                        myY(pointCount) = r
+                        ReDim Preserve myX(pointCount)
+                        ' Bars sit at X = 1, 2, 3... in list order; the first entry is plotted at X
                         ' = 1.
-                        myX(apples) = apples + 1
-                        apples += 1
+                        myX(pointCount) = pointCount + 1
+                        pointCount += 1
                     Else
                         lbColumns.Items.Add("Error-" & workingWithDataset.Columns(i).ColumnName)
                         ' A failed correlation still gets a point (its Y stays 0) so list
                         ' positions and point indices stay aligned.
-                        ReDim Preserve myY(apples)
-                        ReDim Preserve myX(apples)
-                        myX(apples) = apples + 1
-                        apples += 1
+                        ReDim Preserve myY(pointCount)
+                        ReDim Preserve myX(pointCount)
+                        myX(pointCount) = pointCount + 1
+                        pointCount += 1
                     End If
 
                     If raiseEvents = True Then
@@ -218,12 +218,11 @@ Public Class frmCorrelation
     Private Function setPointStyles() As Integer
 
         Dim c As Integer
-        Dim i, j As Integer
+        Dim i As Integer
         Dim coll As PointStylesCollection = crtJimmy.ChartGroups(0).ChartData.PointStylesList
 
         ' Removed from the end so the remaining indices stay valid during removal.
-        j = coll.Count - 1
-        For i = j To 0 Step -1
+        For i = coll.Count - 1 To 0 Step -1
             coll.RemoveAt(i)
         Next
 

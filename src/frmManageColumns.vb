@@ -48,9 +48,9 @@ Public Class frmManageColumns
     Public Sub populateListBox(Optional ByVal makeSelection As Boolean = False)
         lbColumns.Items.Clear()
         Dim thisDatatable As DataTable = masterDataset.Tables(datasetName)
-        Dim columnCount As Integer
-        For columnCount = 0 To thisDatatable.Columns.Count - 1
-            lbColumns.Items.Add(thisDatatable.Columns.Item(columnCount).ColumnName)
+        Dim i As Integer
+        For i = 0 To thisDatatable.Columns.Count - 1
+            lbColumns.Items.Add(thisDatatable.Columns.Item(i).ColumnName)
         Next
         ' The old selection may name a column that no longer exists, so the label is cleared until
         ' a new one is picked.

@@ -85,7 +85,7 @@ Public Class frmPartitionDataMultiple
         Dim count1 As Integer
         Dim datasetName As String
         Dim totalRows As Integer = 0
-        Dim numOfEvents As Integer
+        Dim childRowCount As Integer
         Dim sourceDataset As String
 
         ' Grid rows start at 1 because row 0 is the header. The trailing blank row adds nothing to
@@ -96,7 +96,7 @@ Public Class frmPartitionDataMultiple
 
 
         Dim partitionParameter(1) As Object
-        Dim sourceDatasetLasts As Boolean = False
+        Dim sourceFullyUsed As Boolean = False
         Dim firstChild As String = ""
 
         sourceDataset = cmbDatasets.Text
@@ -106,7 +106,7 @@ Public Class frmPartitionDataMultiple
         End If
 
         ' The source is deleted only when the children use exactly all of its rows.
-        If totalRows = masterDataset.Tables(sourceDataset).Rows.Count Then sourceDatasetLasts = True
+        If totalRows = masterDataset.Tables(sourceDataset).Rows.Count Then sourceFullyUsed = True
 
         If totalRows > masterDataset.Tables(sourceDataset).Rows.Count Then
             MsgBox("Sum of rows of child datasets must be less than that of the parent dataset")
@@ -120,15 +120,15 @@ Public Class frmPartitionDataMultiple
                 Return -1
             End If
 
-            numOfEvents = CInt(grdfPartition(count1, 3))
+            childRowCount = CInt(grdfPartition(count1, 3))
 
             ' Rows with an empty label, zero rows, or more rows than the source are skipped
             ' silently.
-            If datasetName <> "" And numOfEvents > 0 And numOfEvents < (masterDataset.Tables(sourceDataset).Rows.Count() + 1) Then
+            If datasetName <> "" And childRowCount > 0 And childRowCount < (masterDataset.Tables(sourceDataset).Rows.Count() + 1) Then
 
                 partitionParameter(0) = 0  'start at row number 0 for first child
                 ' The bounds are inclusive row indexes. For example, 50 rows gives 0 to 49.
-                partitionParameter(1) = numOfEvents - 1 'number of rows is from 0 onwards
+                partitionParameter(1) = childRowCount - 1 'number of rows is from 0 onwards
 
                 ' A failed child is reported and skipped, so the loop goes on with the other rows.
                 If createDataset(datasetName, sourceDataset, NS_PARTITIONDB_TYPES.ContiguousBlock, partitionParameter, "", True) <> 0 Then MsgBox(lastError) : Continue For
@@ -142,13 +142,13 @@ Public Class frmPartitionDataMultiple
 
         ' Deletion comes after the loop, so every child is built while the source table still
         ' exists. A source left with rows, because a child was skipped or failed, is kept.
-        If sourceDatasetLasts And masterDataset.Tables(sourceDataset).Rows.Count = 0 Then
+        If sourceFullyUsed And masterDataset.Tables(sourceDataset).Rows.Count = 0 Then
             If mdleDataAccess.deleteDataset(sourceDataset) <> 0 Then MsgBox(lastError)
             ' The first child created becomes master. Quotes are doubled so the label is valid
             ' inside the Select filter.
             Dim rowsOfchildDataset() As DataRow = _
             masterDataset.Tables("NSDatasetsInfo").Select("DatasetName='" & Replace(firstChild, "'", "''") & "'")
-            rowsOfchildDataset(0)("isMaster") = Boolean.Parse("True")
+            rowsOfchildDataset(0)("isMaster") = True
             rowsOfchildDataset(0).AcceptChanges()
         End If
 
@@ -295,7 +295,7 @@ Public Class frmPartitionDataMultiple
 #Region "Other subs"
     Sub deleteDataSet()
 
-        Dim deleteRow As Integer = CType(grdfPartition.Selection.r1, Integer)
+        Dim deleteRow As Integer = grdfPartition.Selection.r1
         Dim dataSetLabel As String = CType(grdfPartition.Rows(deleteRow)(1), String)
         Dim response As MsgBoxResult = MsgBox("Do you really want to delete " & dataSetLabel & "? This action cannot be undone.", MsgBoxStyle.YesNo, fProject.messageBoxTitle)
         ' Either Yes or Ok counts as confirmation.

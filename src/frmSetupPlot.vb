@@ -197,14 +197,14 @@ Public Class frmSetupPlot
 
         interfaceLoading = True
 
-        Dim startF As Integer
-        Dim startR As Integer
+        Dim startRow As Integer
+        Dim endRow As Integer
         Dim colIndex As Integer
 
-        startF = CInt(tbStartFrom.Text)
+        startRow = CInt(tbStartFrom.Text)
 
         ' Last row of the first window; e.g. start 1, window 50 gives rows 1 to 50.
-        startR = startF + CInt(tbWindow.Text) - 1
+        endRow = startRow + CInt(tbWindow.Text) - 1
 
         ReDim colIndexes(lbColumns.SelectedIndices.Count - 1)
 
@@ -214,7 +214,7 @@ Public Class frmSetupPlot
         Next
 
         ' Streaming always uses automatic Y scaling.
-        If fShowData.customPlot(sourceDataset, colIndexes, startF, startR, -1, -1) <> 0 Then
+        If fShowData.customPlot(sourceDataset, colIndexes, startRow, endRow, -1, -1) <> 0 Then
             MsgBox(mdleErrorHandling.lastError)
             interfaceLoading = False
         Else

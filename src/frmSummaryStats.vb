@@ -129,12 +129,12 @@ Public Class frmSummaryStats
                     grdfSummary.Item(3, 2) = "Numeric"
                     ' "###0.00000" always shows five decimals and at least one integer digit, e.g.
                     ' 3.14159265 gives "3.14159" and 0.5 gives "0.50000".
-                    grdfSummary.Item(4, 2) = Format(AVG, "###0.00000").ToString
-                    grdfSummary.Item(5, 2) = Format(SD, "###0.00000").ToString
-                    grdfSummary.Item(6, 2) = Format(var, "###0.00000").ToString
-                    grdfSummary.Item(7, 2) = Format(min, "###0.00000").ToString
-                    grdfSummary.Item(8, 2) = Format(MAX, "###0.00000").ToString
-                    grdfSummary.Item(9, 2) = Format(sum, "###0.00000").ToString
+                    grdfSummary.Item(4, 2) = Format(AVG, "###0.00000")
+                    grdfSummary.Item(5, 2) = Format(SD, "###0.00000")
+                    grdfSummary.Item(6, 2) = Format(var, "###0.00000")
+                    grdfSummary.Item(7, 2) = Format(min, "###0.00000")
+                    grdfSummary.Item(8, 2) = Format(MAX, "###0.00000")
+                    grdfSummary.Item(9, 2) = Format(sum, "###0.00000")
                 Else
                     ' A "skip" column gets a blank type, and every stat cell is cleared so values
                     ' from the previously shown column do not remain.
