@@ -188,7 +188,7 @@ Partial Public Class mdleDataAccess
 
         'Use use the first non-empty line of the file that's delimited consistently to 
         'identify are its values are literals or actual field names
-        splitArr = rows(0 + numrowstoskip).Split(setChars)
+        splitArr = rows(numrowstoskip).Split(setChars)
 
         ' A field counts as a name only if it is neither numeric nor empty. If every field is
         ' numeric or blank, the row is data and firstRowHasFieldNames is set False. Otherwise the
